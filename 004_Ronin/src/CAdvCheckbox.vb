@@ -1,0 +1,7 @@
+''' <summary>
+''' Adds no members; behaves exactly as a standard CheckBox.
+''' </summary>
+Public Class CAdvCheckBox
+    Inherits CheckBox
+
+End Class
