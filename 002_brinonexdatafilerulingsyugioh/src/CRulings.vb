@@ -48,23 +48,18 @@ Public Class CRulings
 #Region "Private Properties/Variables"
 
     Private Shared s_objName As String = GetType(CRulings).FullName
-    Private Shared s_encrypter As ICryptoTransform
-    Private Shared s_decrypter As ICryptoTransform
+    ' A transform carries state from one use to the next, so each call makes its own from these
+    Private Shared s_des As New DESCryptoServiceProvider
+    Private Shared s_key() As Byte = {0, 0, 0, 0, 0, 0, 0, 0}
+    Private Shared s_vector() As Byte = {0, 0, 0, 0, 0, 0, 0, 0}
 
 #End Region
 
 #Region "Constructors - Destructors"
 
     Shared Sub New()
-        Dim dcsp As New DESCryptoServiceProvider
-        Dim rgESKey() As Byte = {0, 0, 0, 0, 0, 0, 0, 0}
-        Dim rgESVector() As Byte = {0, 0, 0, 0, 0, 0, 0, 0}
-
-        GenerateEncryptionData(rgESKey, ERAK)
-        GenerateEncryptionData(rgESVector, ERAV)
-
-        s_encrypter = dcsp.CreateEncryptor(rgESKey, rgESVector)
-        s_decrypter = dcsp.CreateDecryptor(rgESKey, rgESVector)
+        GenerateEncryptionData(s_key, ERAK)
+        GenerateEncryptionData(s_vector, ERAV)
     End Sub
 
     Friend Sub New(ByVal conn As eDBConnection)
@@ -271,7 +266,7 @@ Public Class CRulings
     ' Decrypt the contents of the specified byte array
     Private Shared Function DecryptString(ByVal rg As Byte()) As String
         Dim ms As New MemoryStream
-        Dim stream As New CryptoStream(ms, s_decrypter, _
+        Dim stream As New CryptoStream(ms, s_des.CreateDecryptor(s_key, s_vector), _
             CryptoStreamMode.Write)
 
         stream.Write(rg, 0, rg.Length)
@@ -285,7 +280,7 @@ Public Class CRulings
     Private Shared Function EncryptString(ByVal str As String) As Byte()
         Dim ms As New MemoryStream
         Dim data() As Byte = Encoding.UTF8.GetBytes(str)
-        Dim stream As New CryptoStream(ms, s_encrypter, _
+        Dim stream As New CryptoStream(ms, s_des.CreateEncryptor(s_key, s_vector), _
             CryptoStreamMode.Write)
 
         stream.Write(data, 0, data.Length)
