@@ -37,9 +37,9 @@ Public Class CAdvStats
 		m_dtOpAttack.Columns.Add(COLUMN_VALUE, GetType(System.Int32))
 
 		m_dtOpAttack.Rows.Add( New Object() {"<", ZalreNo.Application.Databases.Yugioh.Constants.Operator.LessThan} )
-		m_dtOpAttack.Rows.Add( New Object() {"<=", ZalreNo.Application.Databases.Yugioh.Constants.Operator.LessThanOrEqual} )
-		m_dtOpAttack.Rows.Add( New Object() {"=", ZalreNo.Application.Databases.Yugioh.Constants.Operator.Equal} )
-		m_dtOpAttack.Rows.Add( New Object() {">=", ZalreNo.Application.Databases.Yugioh.Constants.Operator.GreaterThanOrEqual} )
+		m_dtOpAttack.Rows.Add( New Object() {"<=", ZalreNo.Application.Databases.Yugioh.Constants.Operator.LessThanOrEquals} )
+		m_dtOpAttack.Rows.Add( New Object() {"=", ZalreNo.Application.Databases.Yugioh.Constants.Operator.Equals} )
+		m_dtOpAttack.Rows.Add( New Object() {">=", ZalreNo.Application.Databases.Yugioh.Constants.Operator.GreaterThanOrEquals} )
 		m_dtOpAttack.Rows.Add( New Object() {">", ZalreNo.Application.Databases.Yugioh.Constants.Operator.GreaterThan} )
 
 		' Each combobox gets its own copy of the table. Sharing one DataSource would share one
@@ -219,7 +219,7 @@ Public Class CAdvStats
 			.ValueMember = COLUMN_VALUE
 
 			' Equal is the operator shown before any database state is matched.
-			.SelectedValue = ZalreNo.Application.Databases.Yugioh.Constants.Operator.Equal
+			.SelectedValue = ZalreNo.Application.Databases.Yugioh.Constants.Operator.Equals
 		End With
 
 		With Me.m_opAttack
@@ -227,7 +227,7 @@ Public Class CAdvStats
 			.DisplayMember = COLUMN_OP
 			.ValueMember = COLUMN_VALUE
 
-			.SelectedValue = ZalreNo.Application.Databases.Yugioh.Constants.Operator.Equal
+			.SelectedValue = ZalreNo.Application.Databases.Yugioh.Constants.Operator.Equals
 		End With
 
 		With Me.m_opDefense
@@ -235,7 +235,7 @@ Public Class CAdvStats
 			.DisplayMember = COLUMN_OP
 			.ValueMember = COLUMN_VALUE
 
-			.SelectedValue = ZalreNo.Application.Databases.Yugioh.Constants.Operator.Equal
+			.SelectedValue = ZalreNo.Application.Databases.Yugioh.Constants.Operator.Equals
 		End With
 	End Sub
 

@@ -17,8 +17,27 @@ namespace ZalreNo.Application.Controls
 				(int)lParam.ToInt32()) == 1);
 		}
 
+		/// <summary>
+		/// Selects and focuses a row once the current event handler has returned, so the
+		/// selection is not undone by the message still being handled.
+		/// </summary>
+		public static void AsyncSelectListViewItem(ListView pListView, int index)
+		{
+			pListView.BeginInvoke((MethodInvoker)delegate
+			{
+				ListViewItem pItem = pListView.Items[index];
+				pItem.Selected = true;
+				pItem.Focused = true;
+			});
+		}
+
 		public ApiHelpers() {}
 	}
+
+	/// <summary>
+	/// Converts an item of a bound list to the text offered for it.
+	/// </summary>
+	public delegate string ObjectToString(object pObject);
 
 	//
 	// Custom string enumeration for ListBoxes and ComboBoxes
@@ -67,6 +86,24 @@ namespace ZalreNo.Application.Controls
 			else
 				num=1;
 			return num;
+		}
+
+		/// <summary>
+		/// Fills rgelt with up to celt converted items and sets pceltFetched to their number;
+		/// returns 0 when all celt were fetched and 1 when the list ran out first.
+		/// </summary>
+		public virtual int Next(int celt, string[] rgelt, out int pceltFetched)
+		{
+			int fetched = 0;
+			while (fetched < celt && m_pEnum.MoveNext())
+			{
+				rgelt[fetched] = m_pConverter(m_pEnum.Current);
+				fetched++;
+			}
+			pceltFetched = fetched;
+			if (fetched == celt)
+				return 0;
+			return 1;
 		}
 
 		//
@@ -126,6 +163,24 @@ namespace ZalreNo.Application.Controls
 			return num;
 		}
 
+		/// <summary>
+		/// Fills rgelt with up to celt converted items and sets pceltFetched to their number;
+		/// returns 0 when all celt were fetched and 1 when the list ran out first.
+		/// </summary>
+		public virtual int Next(int celt, string[] rgelt, out int pceltFetched)
+		{
+			int fetched = 0;
+			while (fetched < celt && m_pEnum.MoveNext())
+			{
+				rgelt[fetched] = m_pConverter(m_pEnum.Current);
+				fetched++;
+			}
+			pceltFetched = fetched;
+			if (fetched == celt)
+				return 0;
+			return 1;
+		}
+
 		//
 		// Fields
 		//
@@ -136,16 +191,34 @@ namespace ZalreNo.Application.Controls
 
 	public class AutoComplete
 	{
+		/// <summary>
+		/// Offers the converted items of pBindList as the suggestions of pTextBox through the
+		/// framework's own TextBox auto-complete, refilled whenever the list changes.
+		/// </summary>
+		public AutoComplete(TextBox pTextBox, IBindingList pBindList, ObjectToString pConverter)
+		{
+			m_pTextBox = pTextBox;
+			m_pEnum = new BindingListConverter(pBindList, pConverter);
+			pBindList.ListChanged += new ListChangedEventHandler(OnListChanged);
+			m_pTextBox.AutoCompleteSource = AutoCompleteSource.CustomSource;
+			Refill();
+			m_bEnabled = true;
+		}
+
 		public bool AutoAppend
 		{
 			[return: MarshalAs(UnmanagedType.U1)]
 			get {return ((((m_dwOptions >> 1) & 1)) != 0);}
+			[param: MarshalAs(UnmanagedType.U1)]
+			set {SetOption(2, value);}
 		}
 
 		public bool AutoSuggest
 		{
 			[return: MarshalAs(UnmanagedType.U1)]
 			get {return (((m_dwOptions & 1)) != 0);}
+			[param: MarshalAs(UnmanagedType.U1)]
+			set {SetOption(1, value);}
 		}
 
 		public bool Enabled
@@ -182,14 +255,61 @@ namespace ZalreNo.Application.Controls
 		{
 			[return: MarshalAs(UnmanagedType.U1)]
 			get {return ((((m_dwOptions >> 4) & 1)) != 0);}
+			[param: MarshalAs(UnmanagedType.U1)]
+			set {SetOption(0x10, value);}
 		}
 		
+		//
+		// Helper methods
+		//
+		private void SetOption(uint dwOption, bool bSet)
+		{
+			if (bSet)
+				m_dwOptions |= dwOption;
+			else
+				m_dwOptions &= ~dwOption;
+			// Only suggest and append have a framework mode; the other options are kept for
+			// their getters.
+			if (AutoSuggest && AutoAppend)
+				m_pTextBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend;
+			else if (AutoSuggest)
+				m_pTextBox.AutoCompleteMode = AutoCompleteMode.Suggest;
+			else if (AutoAppend)
+				m_pTextBox.AutoCompleteMode = AutoCompleteMode.Append;
+			else
+				m_pTextBox.AutoCompleteMode = AutoCompleteMode.None;
+		}
+
+		private void OnListChanged(object pSender, ListChangedEventArgs pArgs)
+		{
+			Refill();
+		}
+
+		private void Refill()
+		{
+			// The suggestions are read through the string enumeration in blocks, and the whole
+			// source is replaced at once so the text box restarts its suggestions only once.
+			AutoCompleteStringCollection pItems = new AutoCompleteStringCollection();
+			string[] rgItems = new string[64];
+			int fetched, hr;
+			m_pEnum.Reset();
+			do
+			{
+				hr = m_pEnum.Next(rgItems.Length, rgItems, out fetched);
+				for (int iDex = 0; iDex < fetched; iDex++)
+					pItems.Add(rgItems[iDex]);
+			} while (hr == 0);
+			m_pTextBox.AutoCompleteCustomSource = pItems;
+		}
+
 		//
 		// Fields
 		//
 		unsafe IAutoComplete2 * m_pac;
 		bool m_bEnabled;
 		uint m_dwOptions;
+		TextBox m_pTextBox;
+		UCOMIEnumString m_pEnum;
 	}
 
 	public class AutoCompleteTextBox : TextBox
@@ -708,6 +828,17 @@ namespace ZalreNo.Application.Controls
 			get {return m_readOnly;}
 			[param: MarshalAs(UnmanagedType.U1)]
 			set {m_readOnly=value;}
+		}
+
+		/// <summary>
+		/// Shows a node in the bold form of the tree's font.
+		/// </summary>
+		public void MakeNodeBold(TreeNode pNode)
+		{
+			pNode.NodeFont = new Font(Font, FontStyle.Bold);
+			// Setting the text again makes the tree measure the node in its new font, so the
+			// wider bold text is not clipped.
+			pNode.Text = pNode.Text;
 		}
 
 		//

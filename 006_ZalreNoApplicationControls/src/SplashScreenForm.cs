@@ -20,6 +20,25 @@ namespace ZalreNo.Application.Controls
         private Bitmap m_pBackground;
         private Label m_pStatusLabel;
         private string m_pStatusMessage;
+        private static IntPtr s_pUpdateLayeredWindow;
+
+        static SplashScreenForm()
+        {
+            // UpdateLayeredWindow is looked up at run time; where user32 or the entry point does
+            // not exist the address stays zero and the splash paints itself.
+            try
+            {
+                s_pUpdateLayeredWindow = Module.GetProcAddress(Module.LoadLibraryA("user32.dll"), "UpdateLayeredWindow");
+            }
+            catch (DllNotFoundException)
+            {
+                s_pUpdateLayeredWindow = IntPtr.Zero;
+            }
+            catch (EntryPointNotFoundException)
+            {
+                s_pUpdateLayeredWindow = IntPtr.Zero;
+            }
+        }
 		
 		public SplashScreenForm()
         {						
@@ -32,6 +51,7 @@ namespace ZalreNo.Application.Controls
             // A layered window draws its own shape from the bitmap's alpha, so it gets no border;
             // otherwise a fixed single border is used.
             m_borderStyle = m_layered ? FormBorderStyle.None : FormBorderStyle.FixedSingle;
+            base.FormBorderStyle = m_borderStyle;
 		}
 
         public override System.Drawing.Image BackgroundImage
@@ -251,6 +271,37 @@ namespace ZalreNo.Application.Controls
             }
 
 			return pLayeredImage;
+		}
+
+		/// <summary>
+		/// Pushes the background, with the status message drawn on it, to the layered window;
+		/// the bitmap's alpha gives the window its shape.
+		/// </summary>
+		private unsafe void UpdateLayeredImage()
+		{
+			Bitmap pImage = CreateLayeredImage();
+			if (pImage == null)
+				return;
+
+			IntPtr hScreenDC = Module.GetDC(IntPtr.Zero);
+			IntPtr hMemDC = Module.CreateCompatibleDC(hScreenDC);
+			IntPtr hBitmap = pImage.GetHbitmap(Color.FromArgb(0));
+			IntPtr hOldBitmap = Module.SelectObject(hMemDC, hBitmap);
+			Size size = pImage.Size;
+			Point source = Point.Empty;
+			// BLENDFUNCTION: AC_SRC_OVER, constant alpha 255, AC_SRC_ALPHA (per-pixel alpha).
+			int blend = 0x01FF0000;
+			const int ULW_ALPHA = 2;
+
+			// The window keeps its position (no destination point) and takes the image's size.
+			((delegate* unmanaged[Stdcall]<IntPtr, IntPtr, Point*, Size*, IntPtr, Point*, int, int*, int, int>)s_pUpdateLayeredWindow)(
+				Handle, hScreenDC, null, &size, hMemDC, &source, 0, &blend, ULW_ALPHA);
+
+			Module.SelectObject(hMemDC, hOldBitmap);
+			Module.DeleteObject(hBitmap);
+			Module.DeleteDC(hMemDC);
+			Module.ReleaseDC(IntPtr.Zero, hScreenDC);
+			pImage.Dispose();
 		}
     }	
 }

@@ -6,6 +6,10 @@ using System.Windows.Forms;
 
 namespace ZalreNo.Application.Controls
 {
+    /// <summary>
+    /// Raised when a caption expands or collapses.
+    /// </summary>
+    public delegate void CaptionStateChangeHandler();
 
     public partial class TaskPaneCaption : Panel
     {
@@ -321,6 +325,41 @@ namespace ZalreNo.Application.Controls
             brightPen.Dispose();
 
             pPaintArgs.Graphics.SmoothingMode = prevMode;
+        }
+
+        private void PaintButton(PaintEventArgs pPaintArgs)
+        {
+            Graphics pg = pPaintArgs.Graphics;
+            SmoothingMode prevMode = pg.SmoothingMode;
+            Rectangle circle = new Rectangle(m_hotRect.X, m_hotRect.Y, m_hotRect.Width - 1, m_hotRect.Height - 1);
+
+            pg.SmoothingMode = SmoothingMode.AntiAlias;
+
+            // Under the pointer the button is filled with the highlight colour; the ring and the
+            // chevrons are drawn in the button colour.
+            if (m_highlight)
+            {
+                SolidBrush brush = new SolidBrush(m_buttonHighlightColor);
+                pg.FillEllipse(brush, circle);
+                brush.Dispose();
+            }
+
+            Pen pen = new Pen(m_buttonForeColor);
+            pg.DrawEllipse(pen, circle);
+            pen.Dispose();
+
+            // Two chevrons point up while expanded (a click collapses) and down while collapsed.
+            pen = new Pen(m_buttonForeColor, 1.5f);
+            int cx = m_hotRect.X + 7;
+            for (int row = m_hotRect.Y + 4; row <= m_hotRect.Y + 8; row += 4)
+            {
+                int tip = (m_state == CaptionState.Expanded) ? row : row + 3;
+                int ends = (m_state == CaptionState.Expanded) ? row + 3 : row;
+                pg.DrawLines(pen, new Point[] { new Point(cx - 3, ends), new Point(cx, tip), new Point(cx + 3, ends) });
+            }
+            pen.Dispose();
+
+            pg.SmoothingMode = prevMode;
         }
 
         private void PaintText(PaintEventArgs pPaintArgs)

@@ -118,5 +118,38 @@ namespace ZalreNo.Application.Controls
             OnTextChanged( pArgs );
             base.OnSizeChanged (pArgs);
         }
+
+        /// <summary>
+        /// The preferred height is what the text needs at the current width inside the padding,
+        /// plus the top and bottom padding.
+        /// </summary>
+        protected override void OnTextChanged(System.EventArgs pArgs)
+        {
+            Bitmap pBitmap = new Bitmap(1, 1);
+            Graphics pGraphics = Graphics.FromImage(pBitmap);
+            SizeF pSize = pGraphics.MeasureString(Text, Font, System.Math.Max(TextBounds.Width, 1), m_multiLine ? s_psfMultiLine : s_psfSingleLine);
+            pGraphics.Dispose();
+            pBitmap.Dispose();
+
+            m_preferredHeight = (int)System.Math.Ceiling(pSize.Height) + DockPadding.Top + DockPadding.Bottom;
+            Invalidate();
+            base.OnTextChanged(pArgs);
+        }
+
+        protected override void OnPaint(PaintEventArgs pPaintArgs)
+        {
+            SolidBrush pBrush = new SolidBrush(ForeColor);
+            pPaintArgs.Graphics.DrawString(Text, Font, pBrush, TextBounds, m_multiLine ? s_psfMultiLine : s_psfSingleLine);
+            pBrush.Dispose();
+            base.OnPaint(pPaintArgs);
+        }
+
+        private Rectangle TextBounds
+        {
+            get
+            {
+                return new Rectangle(DockPadding.Left, DockPadding.Top, Width - DockPadding.Left - DockPadding.Right, Height - DockPadding.Top - DockPadding.Bottom);
+            }
+        }
     }  
 }
