@@ -8,7 +8,7 @@ Imports ZalreNo.Database
 Imports ZalreNo.Application
 
 Public Class CCardSetTreeView
-    Implements IDataBind.IDataBound
+    Implements IDataBound
 
     Public Sub New()
         MyBase.New()
@@ -160,7 +160,7 @@ Public Class CCardSetTreeView
 #End Region
 
 #Region " IDataBind Implementation "
-    Public Sub Bind(ByVal dbs As ZalreNo.Application.Databases.Yugioh.CDatabase) Implements IDataBind.IDataBound.Bind
+    Public Sub Bind(ByVal dbs As ZalreNo.Application.Databases.Yugioh.CDatabase) Implements IDataBound.Bind
         m_dvPrints = dbs.ApplicationViews.Print
         m_dtPrints = dbs.Tables.Print
 
@@ -180,7 +180,7 @@ Public Class CCardSetTreeView
         Me.OnPrintViewChanged(Me, New ListChangedEventArgs(ListChangedType.Reset, 0))
     End Sub
 
-    Public ReadOnly Property CanUnbind() As Boolean Implements IDataBind.IDataBound.CanUnbind
+    Public ReadOnly Property CanUnbind() As Boolean Implements IDataBound.CanUnbind
         Get
             Return True
         End Get
@@ -190,7 +190,7 @@ Public Class CCardSetTreeView
     ''' The tree is emptied and every column and relation is released. Bind must be called again
     ''' before the next refresh.
     ''' </summary>
-    Public Sub Unbind() Implements IDataBind.IDataBound.Unbind
+    Public Sub Unbind() Implements IDataBound.Unbind
         m_treeView.Nodes.Clear()
 
         m_drSeries = Nothing

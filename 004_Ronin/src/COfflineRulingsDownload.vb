@@ -192,7 +192,7 @@ Public Class COfflineRulingsDownload
             End Get
         End Property
 
-        Public ReadOnly Property WaitHandle() As System.Threading.WaitHandle Implements IWebRequestHandler.WaitHandle
+        Public ReadOnly Property WaitHandle() As System.Threading.WaitHandle
             Get
                 Return m_event
             End Get
