@@ -13,26 +13,12 @@ Imports Ronin.WebServiceStandIn
 Public Class WebServiceTests
     Implements IDisposable
 
-    Private ReadOnly m_registry As String = Path.Combine(Path.GetTempPath(), "ronin-tests-" & Guid.NewGuid().ToString("N") & ".edb")
-    Private ReadOnly m_proxy As WebProxy
-    Private ReadOnly m_service As CWebService
-
-    Public Sub New()
-        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        m_proxy = New WebProxy("127.0.0.1", CType(probe.LocalEndpoint, IPEndPoint).Port)
-        probe.Stop()
-
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ronin_en.edb"), m_registry)
-        m_service = New CWebService(m_proxy.Address.Port, m_registry)
-        Dim server As New Thread(AddressOf m_service.Run)
-        server.IsBackground = True
-        server.Start()
-    End Sub
+    Private ReadOnly m_service As New CStandIn()
+    Private ReadOnly m_registry As String = m_service.Registry
+    Private ReadOnly m_proxy As WebProxy = m_service.Proxy
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        m_service.Close()
-        File.Delete(m_registry)
+        m_service.Dispose()
     End Sub
 
     Private Class CHandler
@@ -97,5 +83,34 @@ Public Class WebServiceTests
         Dim handler As CHandler = Await(Function(p) CGetLatestDatabaseVersion.Invoke(p, "1.0.0.0"))
         Assert.Null(handler.Result)
         Assert.Contains(Path.GetFileName(m_registry), Assert.IsType(Of Web.Services.Protocols.SoapException)(handler.Failure).Message)
+    End Sub
+End Class
+
+''' <summary>
+''' The web service stand-in on a free loopback port, serving a copy of the shipped registry.
+''' </summary>
+Friend Class CStandIn
+    Implements IDisposable
+
+    Public ReadOnly Registry As String = Path.Combine(Path.GetTempPath(), "ronin-tests-" & Guid.NewGuid().ToString("N") & ".edb")
+    Public ReadOnly Proxy As WebProxy
+    Private ReadOnly m_service As CWebService
+
+    Public Sub New()
+        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        Proxy = New WebProxy("127.0.0.1", CType(probe.LocalEndpoint, IPEndPoint).Port)
+        probe.Stop()
+
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ronin_en.edb"), Registry)
+        m_service = New CWebService(Proxy.Address.Port, Registry)
+        Dim server As New Thread(AddressOf m_service.Run)
+        server.IsBackground = True
+        server.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_service.Close()
+        File.Delete(Registry)
     End Sub
 End Class

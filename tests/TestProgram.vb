@@ -1,0 +1,103 @@
+Imports System.Reflection
+Imports System.Runtime.ExceptionServices
+Imports System.Threading
+Imports System.Windows.Forms
+Imports Xunit
+Imports Ronin
+
+' The program's windows and its Shared state (CGlobals) are used by one test at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs the program as CMain.Main starts it, and reaches its controls.
+''' </summary>
+Friend Module TestProgram
+
+    ''' <summary>
+    ''' Runs CMain.Main (offline or online) and, once the main window shows, the job on its
+    ''' thread; then closes it. Any other window shown meanwhile (a message box) goes to onOther.
+    ''' The user's settings that the jobs change are put back.
+    ''' </summary>
+    Sub RunMain(ByVal offline As Boolean, ByVal job As Action(Of CMainForm), Optional ByVal onOther As Action(Of Form) = Nothing)
+        Dim failure As Exception = Nothing, started As Boolean
+        Dim onIdle As EventHandler = _
+            Sub()
+                ' the windows of this run (those of earlier runs stay open on their own threads)
+                For Each form As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso Not f.InvokeRequired).ToArray()
+                    If TypeOf form Is CMainForm AndAlso Not started Then
+                        started = True
+                        Try
+                            job(CType(form, CMainForm))
+                        Catch ex As Exception
+                            failure = ex
+                        End Try
+                        form.Close()
+                    ElseIf Not TypeOf form Is CMainForm AndAlso Not TypeOf form Is CSplash AndAlso onOther IsNot Nothing Then
+                        onOther(form)
+                    End If
+                Next
+            End Sub
+        Dim options As New COptions()
+        Dim saved As Object() = {options.Startup.OfflineMode, options.Window.ActiveTabPage, options.Window.SplitPercent, options.Window.ShowCardFinder,
+                                 options.Window.ShowRestrictionList, options.CardFinder.AlwaysOnTop, options.CardFinder.SynchronizeView}
+        Dim restore As Action(Of COptions, Object()) = _
+            Sub(o, v)
+                o.Startup.OfflineMode = CBool(v(0)) : o.Window.ActiveTabPage = CInt(v(1)) : o.Window.SplitPercent = CSng(v(2))
+                o.Window.ShowCardFinder = CBool(v(3)) : o.Window.ShowRestrictionList = CBool(v(4))
+                o.CardFinder.AlwaysOnTop = CBool(v(5)) : o.CardFinder.SynchronizeView = CBool(v(6))
+            End Sub
+        Dim main As New Thread(Sub() CMain.Main(New String() {}))
+
+        restore(options, New Object() {offline, 0, saved(2), False, False, False, True})
+        ' Each run has its own UI thread; a synchronization context left by an earlier run would
+        ' take the completions of this run's downloads.
+        WindowsFormsSynchronizationContext.AutoInstall = False
+        AddHandler Application.Idle, onIdle
+        main.SetApartmentState(ApartmentState.STA)
+        main.Start()
+        Dim ended As Boolean = main.Join(90000)
+        RemoveHandler Application.Idle, onIdle
+        restore(New COptions(), saved)
+        Assert.True(ended, "the main window did not open and close")
+        If failure IsNot Nothing Then ExceptionDispatchInfo.Capture(failure).Throw()
+    End Sub
+
+    ''' <summary>
+    ''' A form's or control's member by its name in the program (designer fields are properties).
+    ''' </summary>
+    Function Part(Of T)(ByVal owner As Object, ByVal name As String) As T
+        Const flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
+        Dim prop As PropertyInfo = owner.GetType().GetProperty(name, flags)
+        Return CType(If(prop IsNot Nothing, prop.GetValue(owner, Nothing), owner.GetType().GetField(name, flags).GetValue(owner)), T)
+    End Function
+
+    Function FindAll(Of T As Control)(ByVal root As Control) As List(Of T)
+        Dim found As New List(Of T)
+        For Each child As Control In root.Controls
+            If TypeOf child Is T Then found.Add(CType(child, T))
+            found.AddRange(FindAll(Of T)(child))
+        Next
+        Return found
+    End Function
+
+    ''' <summary>
+    ''' Raises a control's event as its own input handling does, then lets queued work run.
+    ''' </summary>
+    Sub Raise(ByVal target As Control, ByVal method As String, ByVal args As EventArgs)
+        target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, New Type() {args.GetType()}, Nothing).Invoke(target, New Object() {args})
+        Application.DoEvents()
+    End Sub
+
+    Sub Enter(ByVal box As TextBox, ByVal text As String)
+        box.Text = text
+        Raise(box, "OnKeyUp", New KeyEventArgs(Keys.Return))
+    End Sub
+
+    Sub ClickNode(ByVal tree As TreeView, ByVal node As TreeNode)
+        Application.DoEvents()
+        node.EnsureVisible()
+        Dim click As New MouseEventArgs(MouseButtons.Left, 1, node.Bounds.X + 2, node.Bounds.Y + 2, 0)
+        Raise(tree, "OnMouseDown", click)
+        Raise(tree, "OnMouseUp", click)
+    End Sub
+End Module
