@@ -203,7 +203,7 @@ Public Class CChecklistDocumentFooter
         Dim strRightText As String
 
         ' -- create objects used to render footer --
-        sfRightAlign = StringFormat.GenericDefault
+        sfRightAlign = New StringFormat(StringFormat.GenericDefault)
         ' Far alignment anchored at the right margin makes the page text end at the margin and
         ' extend leftward.
         sfRightAlign.Alignment = StringAlignment.Far

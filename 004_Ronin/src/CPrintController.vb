@@ -81,7 +81,15 @@ Public Class CPrintController
 
             RaiseEvent PageNumberChange(m_page)
 
-            Return MyBase.OnStartPage(doc, args)
+            Dim g As System.Drawing.Graphics = MyBase.OnStartPage(doc, args)
+            ' Mono's printer graphics (libgdiplus on Unix) places and sizes text in points but lines
+            ' in hundredths of an inch: drawing in points scaled by 72/100 puts both where the
+            ' documents measured them.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                g.PageUnit = System.Drawing.GraphicsUnit.Point
+                g.Transform = New System.Drawing.Drawing2D.Matrix(0.72F, 0, 0, 0.72F, 0, 0)
+            End If
+            Return g
         End Function
     End Class
 End Class

@@ -57,9 +57,9 @@ Public Class CResListDocumentFooter
     ''' <param name="y">The Y location to draw (top of the footer)</param>
     ''' <param name="page">The page number</param>
     Public Shared Sub DrawFooter(ByVal args As PrintPageEventArgs, ByVal y As Single, ByVal page As Integer)
-        ' GenericDefault returns a new StringFormat on each call, so setting Alignment here does
-        ' not change the format seen by other callers.
-        Dim formatFooter As StringFormat = StringFormat.GenericDefault
+        ' A copy of GenericDefault, so setting Alignment here does not change the format seen by
+        ' other callers (under Mono GenericDefault is one shared object).
+        Dim formatFooter As StringFormat = New StringFormat(StringFormat.GenericDefault)
         formatFooter.Alignment = StringAlignment.Far                                                    ' Set formatting
         Dim strText As String = String.Format(FOOTER_RIGHTTEXT_FORMAT, page.ToString())    ' Page number text
 

@@ -46,7 +46,7 @@ Public Class CRulingsDocumentFooter
         ' as local. Example: a job at 14:00 at UTC+1 prints 13:00 UTC, five days later.
         validUntil = validDate.AddDays(5).ToUniversalTime
 
-        sf = StringFormat.GenericDefault
+        sf = New StringFormat(StringFormat.GenericDefault)
         sf.Alignment = StringAlignment.Far
 
         ' The month name follows the current culture.

@@ -44,7 +44,7 @@ Public Class CSpoilerDocumentFooter
         Dim strRightText As String
         Dim f As Font
 
-        sf = StringFormat.GenericDefault
+        sf = New StringFormat(StringFormat.GenericDefault)
         ' With Far alignment and a point origin, the right text ends at the right margin x.
         sf.Alignment = StringAlignment.Far
 
