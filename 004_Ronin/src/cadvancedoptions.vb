@@ -99,9 +99,9 @@ Public Class CAdvancedOptions
 
     Private Sub OnNameValidate(ByVal sender As Object, ByVal args As System.ComponentModel.CancelEventArgs) Handles m_nameContains.Validating
         If m_bound Then
-            ' Single quotes are doubled before storing, e.g. it's becomes it''s, so the stored
-            ' value is already escaped and must not be escaped again.
-            m_dbs.Filters.Cards.NameContains = m_nameContains.Text.Replace("'", "''")
+            ' The text is stored as typed; CCardFilters doubles single quotes when it builds the
+            ' filter.
+            m_dbs.Filters.Cards.NameContains = m_nameContains.Text
         End If
     End Sub
 
@@ -137,7 +137,7 @@ Public Class CAdvancedOptions
 
     Private Sub OnTextValidate(ByVal sender As Object, ByVal args As System.ComponentModel.CancelEventArgs) Handles m_textContains.Validating
         If m_bound Then
-            m_dbs.Filters.Cards.TextContains = m_textContains.Text.Replace("'", "''")
+            m_dbs.Filters.Cards.TextContains = m_textContains.Text
         End If
     End Sub
 #End Region

@@ -257,10 +257,11 @@ Public Class CAdvStats
 	''' Set the catalog's state to match the filters.
 	''' </summary>
 	Private Sub MatchDatabaseState()
-		' Filter attributes
-		Me.m_opLevel.SelectedValue = Me.m_dbs.Filters.MonsterCards.Stats.LevelOperator
-		Me.m_opAttack.SelectedValue = Me.m_dbs.Filters.MonsterCards.Stats.AttackOperator
-		Me.m_opDefense.SelectedValue = Me.m_dbs.Filters.MonsterCards.Stats.DefenseOperator
+		' Filter attributes. The value column holds Int32, and Mono matches SelectedValue by Equals, so
+		' the operators are given as Int32; an enum matches no row and leaves a wrong or empty box.
+		Me.m_opLevel.SelectedValue = CInt(Me.m_dbs.Filters.MonsterCards.Stats.LevelOperator)
+		Me.m_opAttack.SelectedValue = CInt(Me.m_dbs.Filters.MonsterCards.Stats.AttackOperator)
+		Me.m_opDefense.SelectedValue = CInt(Me.m_dbs.Filters.MonsterCards.Stats.DefenseOperator)
 
 		Dim stat As Integer = Me.m_dbs.Filters.MonsterCards.Stats.Level
 		If stat <> 9999 Then
