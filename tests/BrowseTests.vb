@@ -1,8 +1,6 @@
 Imports System.ComponentModel
 Imports System.IO
 Imports System.Reflection
-Imports System.Runtime.ExceptionServices
-Imports System.Threading
 Imports System.Windows.Forms
 Imports Xunit
 Imports Ronin

@@ -66,4 +66,53 @@ Public Class DataFileTests
 
         Assert.Equal("9e107d9d372bb6826bd81d3542a419d6", md5.GenerateHashFromFile(file))
     End Sub
+
+    <Fact>
+    Public Sub Rulings_StoredReadBackAndCleared()
+        Dim file As String = Path.Combine(m_dir, "rulings.dat")
+        Dim card As Guid = Guid.NewGuid()
+        Dim rulings As CRulings = CRulingsFile.Open(file, True)
+        Assert.True(rulings.Empty)
+
+        rulings.Timestamp = DateTime.Now
+        rulings.SetRulings(card, New ArrayList(New String() {"First ruling.", "Second ruling, it's ""quoted""."}))
+        rulings.SetRulings(Guid.NewGuid(), New ArrayList(New String() {"Other card."}))
+        rulings.Dispose()
+
+        rulings = CRulingsFile.Open(file)
+        Assert.False(rulings.Empty)
+        Assert.False(rulings.Expired)
+        Assert.Equal(New Object() {"First ruling.", "Second ruling, it's ""quoted""."}, rulings(card).ToArray())
+        Assert.Equal(New Object() {"First ruling.", "Second ruling, it's ""quoted""."}, rulings.GetRulings(card).ToArray())
+        Assert.Empty(rulings(Guid.NewGuid()))
+
+        rulings.Clear()
+        Assert.True(rulings.Empty)
+        rulings.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub Rulings_ExpiredOrTamperedFile_IsPurgedAndRaisesItsEvent()
+        Dim card As Guid = Guid.NewGuid()
+        Dim rulings As CRulings = CRulingsFile.Open(Path.Combine(m_dir, "rulings.dat"), True)
+        Dim expired As Integer = 0, tampered As Integer = 0
+        AddHandler rulings.RulingsExpired, Sub() expired += 1
+        AddHandler rulings.TimeTampered, Sub() tampered += 1
+
+        rulings.Timestamp = DateTime.Now.AddDays(-6)
+        rulings.SetRulings(card, New ArrayList(New String() {"Old ruling."}))
+        Assert.Equal(rulings.Timestamp.AddDays(5), rulings.Expires)
+        Assert.True(rulings.Expired)
+        Assert.Empty(rulings(card))
+        Assert.True(rulings.Empty)
+        Assert.Equal(1, expired)
+
+        rulings.Timestamp = DateTime.Now.AddHours(7)
+        rulings.SetRulings(card, New ArrayList(New String() {"Future ruling."}))
+        Assert.False(rulings.Expired)
+        Assert.Empty(rulings(card))
+        Assert.True(rulings.Empty)
+        Assert.Equal(1, tampered)
+        rulings.Dispose()
+    End Sub
 End Class
