@@ -1,5 +1,4 @@
 Imports System.ComponentModel
-Imports System.IO
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports Xunit
@@ -146,8 +145,7 @@ Public Class BrowseTests
     ''' </summary>
     <Fact>
     Public Sub AdvancedPane_TextWithAnApostrophe_FindsTheCardsHoldingIt()
-        Dim db As New CDatabase(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ronin_en.edb"))
-        db.Open(False)
+        Dim db As CDatabase = OpenRegistry()
         Using adv As New CAdvancedOptions()
             adv.Bind(db)
             Enter(Part(Of TextBox)(adv, "m_textContains"), "owner's")

@@ -8,11 +8,7 @@ Imports ZalreNo.Application.Databases.Yugioh
 ''' </summary>
 Public Class DatabaseTests
 
-    Private ReadOnly m_db As New CDatabase(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ronin_en.edb"))
-
-    Public Sub New()
-        m_db.Open(False)
-    End Sub
+    Private ReadOnly m_db As CDatabase = OpenRegistry()
 
     Private Function Id(ByVal name As String) As Guid
         Return m_db.LookupCardID(name)

@@ -13,11 +13,7 @@ Imports ZalreNo.Application.Databases.Yugioh
 ''' </summary>
 Public Class PrintTests
 
-    Private ReadOnly m_db As New CDatabase(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ronin_en.edb"))
-
-    Public Sub New()
-        m_db.Open(False)
-    End Sub
+    Private ReadOnly m_db As CDatabase = OpenRegistry()
 
     ''' <summary>Renders doc on pages of the given margins and returns the number of pages.</summary>
     Private Shared Function Pages(ByVal doc As PrintDocument, ByVal margins As Margins) As Integer

@@ -71,6 +71,15 @@ Friend Module TestProgram
         Return CType(If(prop IsNot Nothing, prop.GetValue(owner, Nothing), owner.GetType().GetField(name, flags).GetValue(owner)), T)
     End Function
 
+    ''' <summary>
+    ''' The shipped Card Registry, opened from where the program takes it (beside the tests).
+    ''' </summary>
+    Function OpenRegistry() As ZalreNo.Application.Databases.Yugioh.CDatabase
+        Dim db As New ZalreNo.Application.Databases.Yugioh.CDatabase(CDataFileManager.MasterFileName)
+        db.Open(False)
+        Return db
+    End Function
+
     Function FindAll(Of T As Control)(ByVal root As Control) As List(Of T)
         Dim found As New List(Of T)
         For Each child As Control In root.Controls
