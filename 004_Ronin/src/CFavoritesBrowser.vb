@@ -407,6 +407,10 @@ Public Class CFavoritesBrowser
     '*************************************************************************
     Private Sub OnSelectNode(ByVal sender As Object, ByVal args As TreeViewEventArgs) Handles m_treeView.AfterSelect
 
+        ' A click is acted on by OnTreeMouseUp, which follows; acting here too would
+        ' toggle a folder twice.
+        If (args.Action = TreeViewAction.ByMouse) Then Return
+
         '-----------------------------------------------------------------
         'Toggle collapse and expand of folder nodes
         '-----------------------------------------------------------------
@@ -465,8 +469,8 @@ Public Class CFavoritesBrowser
         '-----------------------------------------------------------------
         If (args.Action = TreeViewAction.Unknown) Then
             ' Selections made by code carry Action Unknown and are cancelled here. Only mouse
-            ' and keyboard selections reach AfterSelect, which toggles folders and raises
-            ' CardSelected.
+            ' and keyboard selections reach AfterSelect; a keyboard one toggles folders and
+            ' raises CardSelected there, a click does so in OnTreeMouseUp.
             args.Cancel = True
         ElseIf (TypeOf args.Node Is CFavCardNode) Then
             '-----------------------------------------------------------------
@@ -816,9 +820,10 @@ Public Class CFavoritesBrowser
             '-------------------------------------------------------------------
             For Each node As TreeNode In m_treeView.Nodes
                 ' With more than one expanded folder, the last one in tree order wins;
-                ' OnBeforeExpandNode normally keeps it to one. If none is expanded,
-                ' strFolderOpen stays Nothing and every folder comes back closed.
-                If (node.IsExpanded) Then
+                ' OnBeforeExpandNode normally keeps it to one. An empty folder counts as
+                ' closed (Mono keeps it expanded, as it cannot collapse it). If none is
+                ' expanded, strFolderOpen stays Nothing and every folder comes back closed.
+                If (node.IsExpanded AndAlso node.Nodes.Count > 0) Then
                     strFolderOpen = node.Text
                 End If
             Next
