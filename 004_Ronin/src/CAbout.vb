@@ -22,7 +22,7 @@ Partial Public Class CAbout
       Try
          Dim info As ProcessStartInfo = New ProcessStartInfo(args.Link.LinkData.ToString())
          ' A failed launch is ignored so the dialog stays open.
-         Process.Start(info)
+         CGlobals.ShellStart(info)
       Catch
       End Try
    End Sub

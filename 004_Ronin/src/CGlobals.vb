@@ -54,6 +54,17 @@ Public Class CGlobals
     Win32.SetProcessWorkingSetSize(Diagnostics.Process.GetCurrentProcess.Handle, -1, -1)
   End Sub
   ''' <summary>
+  ''' Opens an address with the desktop's handler. Mono on Linux finds xdg-open for a shell start
+  ''' but never runs it, so where that start fails there, xdg-open is started by name.
+  ''' </summary>
+  Public Shared Sub ShellStart(ByVal info As ProcessStartInfo)
+    Try
+      Process.Start(info)
+    Catch ex As System.ComponentModel.Win32Exception When Environment.OSVersion.Platform = PlatformID.Unix
+      Process.Start(New ProcessStartInfo("xdg-open", ControlChars.Quote & info.FileName & ControlChars.Quote) With {.UseShellExecute = False})
+    End Try
+  End Sub
+  ''' <summary>
   ''' ex must not be Nothing, since its Source and Message are read.
   ''' </summary>
   Public Shared Sub StandardError(ByVal parent As IWin32Window, ByVal caption As String, ByVal message As String, ByVal ex As Exception)

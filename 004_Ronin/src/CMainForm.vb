@@ -289,7 +289,7 @@ Public Class CMainForm
 
         Try
 
-            Process.Start(processInfo)
+            CGlobals.ShellStart(processInfo)
 
         Catch ex As Exception
 
@@ -308,7 +308,7 @@ Public Class CMainForm
 
         Try
 
-            Process.Start(processInfo)
+            CGlobals.ShellStart(processInfo)
 
         Catch ex As Exception
 

@@ -74,7 +74,7 @@ Public Class CUnhandledError
         Try
             ' If no mail handler is registered, Process.Start throws. The catch reports that
             ' instead of failing inside the crash dialog.
-            Process.Start(New ProcessStartInfo(sb.ToString))
+            CGlobals.ShellStart(New ProcessStartInfo(sb.ToString))
         Catch ex As Exception
             CGlobals.StandardError(Nothing, "Launch Error", "Unable to start e-mail client", ex)
         End Try
