@@ -16,9 +16,10 @@ Friend Module TestProgram
     ''' <summary>
     ''' Runs CMain.Main (offline or online) and, once the main window shows, the job on its
     ''' thread; then closes it. Any other window shown meanwhile (a message box) goes to onOther.
-    ''' The user's settings that the jobs change are put back.
+    ''' The user's settings that the jobs change are put back. layout, as Layout gives it, is the
+    ''' window layout the run starts with (else the first tab, no tool windows).
     ''' </summary>
-    Sub RunMain(ByVal offline As Boolean, ByVal job As Action(Of CMainForm), Optional ByVal onOther As Action(Of Form) = Nothing)
+    Sub RunMain(ByVal offline As Boolean, ByVal job As Action(Of CMainForm), Optional ByVal onOther As Action(Of Form) = Nothing, Optional ByVal layout As Object() = Nothing)
         Dim failure As Exception = Nothing, started As Boolean
         Dim onIdle As EventHandler = _
             Sub()
@@ -31,15 +32,14 @@ Friend Module TestProgram
                         Catch ex As Exception
                             failure = ex
                         End Try
-                        form.Close()
+                        If Not form.IsDisposed Then form.Close()
                     ElseIf Not TypeOf form Is CMainForm AndAlso Not TypeOf form Is CSplash AndAlso onOther IsNot Nothing Then
                         onOther(form)
                     End If
                 Next
             End Sub
         Dim options As New COptions()
-        Dim saved As Object() = {options.Startup.OfflineMode, options.Window.ActiveTabPage, options.Window.SplitPercent, options.Window.ShowCardFinder,
-                                 options.Window.ShowRestrictionList, options.CardFinder.AlwaysOnTop, options.CardFinder.SynchronizeView}
+        Dim saved As Object() = TestProgram.Layout(options)
         Dim restore As Action(Of COptions, Object()) = _
             Sub(o, v)
                 o.Startup.OfflineMode = CBool(v(0)) : o.Window.ActiveTabPage = CInt(v(1)) : o.Window.SplitPercent = CSng(v(2))
@@ -48,7 +48,7 @@ Friend Module TestProgram
             End Sub
         Dim main As New Thread(Sub() CMain.Main(New String() {}))
 
-        restore(options, New Object() {offline, 0, saved(2), False, False, False, True})
+        restore(options, If(layout, New Object() {offline, 0, saved(2), False, False, False, True}))
         ' Each run has its own UI thread; a synchronization context left by an earlier run would
         ' take the completions of this run's downloads.
         WindowsFormsSynchronizationContext.AutoInstall = False
@@ -61,6 +61,14 @@ Friend Module TestProgram
         Assert.True(ended, "the main window did not open and close")
         If failure IsNot Nothing Then ExceptionDispatchInfo.Capture(failure).Throw()
     End Sub
+
+    ''' <summary>
+    ''' The saved settings that RunMain puts back.
+    ''' </summary>
+    Function Layout(ByVal options As COptions) As Object()
+        Return New Object() {options.Startup.OfflineMode, options.Window.ActiveTabPage, options.Window.SplitPercent, options.Window.ShowCardFinder,
+                             options.Window.ShowRestrictionList, options.CardFinder.AlwaysOnTop, options.CardFinder.SynchronizeView}
+    End Function
 
     ''' <summary>
     ''' A form's or control's member by its name in the program (designer fields are properties).

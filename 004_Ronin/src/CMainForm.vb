@@ -777,8 +777,9 @@ Public Class CMainForm
     End Sub
 
     ''' <summary>
-    ''' Visible is set before restoring, so a form hidden while minimized reappears. A form that is
-    ''' not minimized is left alone.
+    ''' Visible is set before restoring, so a form hidden while minimized reappears. OnMinimize is
+    ''' held off meanwhile: under Mono showing raises Resize while the form still reads minimized.
+    ''' A form that is not minimized is left alone.
     ''' </summary>
     Private Sub OnTrayOpen( _
     ByVal sender As Object, _
@@ -787,8 +788,10 @@ Public Class CMainForm
         ' Show and restore the form if needed
         If WindowState = FormWindowState.Minimized Then
 
+            RemoveHandler MyBase.Resize, AddressOf OnMinimize
             Visible = True
             WindowState = FormWindowState.Normal
+            AddHandler MyBase.Resize, AddressOf OnMinimize
 
         End If
 
