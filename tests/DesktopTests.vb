@@ -132,25 +132,23 @@ Public Class DesktopTests
             Try
                 RunMain(True, Sub(form)
                                   Dim hide As MenuItem = Part(Of MenuItem)(form, "m_contextHideMin")
+                                  Dim pumpUntil As Action(Of Func(Of Boolean), Integer) =
+                                      Sub(done, seconds)
+                                          Dim deadline As Date = Date.Now.AddSeconds(seconds)
+                                          While Not done() AndAlso Date.Now < deadline
+                                              Application.DoEvents()
+                                          End While
+                                      End Sub
                                   hide.PerformClick()
                                   Try
                                       form.WindowState = FormWindowState.Minimized
-                                      Dim deadline As Date = Date.Now.AddSeconds(5)
-                                      While form.WindowState <> FormWindowState.Minimized AndAlso Date.Now < deadline
-                                          Application.DoEvents()
-                                      End While
+                                      pumpUntil(Function() form.WindowState = FormWindowState.Minimized, 5)
                                       Raise(form, "OnResize", EventArgs.Empty)
                                       Assert.False(form.Visible)
                                       ' as a user reaches the tray icon, after the window manager has hidden it
-                                      deadline = Date.Now.AddSeconds(1)
-                                      While Date.Now < deadline
-                                          Application.DoEvents()
-                                      End While
+                                      pumpUntil(Function() False, 1)
                                       Part(Of MenuItem)(form, "m_contextOpen").PerformClick()
-                                      deadline = Date.Now.AddSeconds(5)
-                                      While form.WindowState <> FormWindowState.Normal AndAlso Date.Now < deadline
-                                          Application.DoEvents()
-                                      End While
+                                      pumpUntil(Function() form.WindowState = FormWindowState.Normal, 5)
                                       Assert.True(form.Visible)
                                       Assert.Equal(FormWindowState.Normal, form.WindowState)
                                   Finally
