@@ -58,10 +58,14 @@ Public Class CGlobals
   ''' but never runs it, so where that start fails there, xdg-open is started by name.
   ''' </summary>
   Public Shared Sub ShellStart(ByVal info As ProcessStartInfo)
+    Dim handler As ProcessStartInfo
     Try
       Process.Start(info)
-    Catch ex As System.ComponentModel.Win32Exception When Environment.OSVersion.Platform = PlatformID.Unix
-      Process.Start(New ProcessStartInfo("xdg-open", ControlChars.Quote & info.FileName & ControlChars.Quote) With {.UseShellExecute = False})
+    Catch ex As System.ComponentModel.Win32Exception
+      If Environment.OSVersion.Platform <> PlatformID.Unix Then Throw
+      handler = New ProcessStartInfo("xdg-open", ControlChars.Quote & info.FileName & ControlChars.Quote)
+      handler.UseShellExecute = False
+      Process.Start(handler)
     End Try
   End Sub
   ''' <summary>

@@ -4,6 +4,7 @@ using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.Drawing.Imaging;
 using System.Drawing.Text;
+using System.Runtime.InteropServices;
 using System.Windows.Forms;
 
 namespace ZalreNo.Application.Controls
@@ -21,6 +22,9 @@ namespace ZalreNo.Application.Controls
         private Label m_pStatusLabel;
         private string m_pStatusMessage;
         private static IntPtr s_pUpdateLayeredWindow;
+
+        [UnmanagedFunctionPointer(CallingConvention.StdCall)]
+        private unsafe delegate int UpdateLayeredWindowProc(IntPtr hwnd, IntPtr hdcDst, Point* pptDst, Size* psize, IntPtr hdcSrc, Point* pptSrc, int crKey, int* pblend, int dwFlags);
 
         static SplashScreenForm()
         {
@@ -294,8 +298,8 @@ namespace ZalreNo.Application.Controls
 			const int ULW_ALPHA = 2;
 
 			// The window keeps its position (no destination point) and takes the image's size.
-			((delegate* unmanaged[Stdcall]<IntPtr, IntPtr, Point*, Size*, IntPtr, Point*, int, int*, int, int>)s_pUpdateLayeredWindow)(
-				Handle, hScreenDC, null, &size, hMemDC, &source, 0, &blend, ULW_ALPHA);
+			UpdateLayeredWindowProc pUpdateLayeredWindow = (UpdateLayeredWindowProc)Marshal.GetDelegateForFunctionPointer(s_pUpdateLayeredWindow, typeof(UpdateLayeredWindowProc));
+			pUpdateLayeredWindow(Handle, hScreenDC, null, &size, hMemDC, &source, 0, &blend, ULW_ALPHA);
 
 			Module.SelectObject(hMemDC, hOldBitmap);
 			Module.DeleteObject(hBitmap);

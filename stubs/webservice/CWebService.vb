@@ -118,12 +118,11 @@ Public Class CWebService
     ''' </summary>
     Private Function Envelope(ByVal method As String, ByVal [call] As XmlElement) As Byte()
         Dim stream As New IO.MemoryStream()
-        Dim w As XmlWriter = XmlWriter.Create(stream, New XmlWriterSettings() With {.Encoding = New Text.UTF8Encoding(False)})
+        Dim w As XmlWriter = BeginEnvelope(stream)
         Dim rulings As XmlNodeList
         Dim texts As New List(Of String)
         Dim name As String
 
-        BeginEnvelope(w)
         Select Case method
             Case "Ping"
                 w.WriteStartElement("tns", "PingResponse", TNS)
@@ -174,10 +173,9 @@ Public Class CWebService
     ''' </summary>
     Private Function Fault(ByVal response As HttpListenerResponse, ByVal code As String, ByVal message As String) As Byte()
         Dim stream As New IO.MemoryStream()
-        Dim w As XmlWriter = XmlWriter.Create(stream, New XmlWriterSettings() With {.Encoding = New Text.UTF8Encoding(False)})
+        Dim w As XmlWriter = BeginEnvelope(stream)
 
         response.StatusCode = 500
-        BeginEnvelope(w)
         w.WriteStartElement("soap", "Fault", SOAP_NS)
         w.WriteElementString("faultcode", code)
         w.WriteElementString("faultstring", message)
@@ -189,7 +187,15 @@ Public Class CWebService
         Return stream.ToArray()
     End Function
 
-    Private Sub BeginEnvelope(ByVal w As XmlWriter)
+    ''' <summary>
+    ''' Returns a writer on the stream (UTF-8, no byte order mark) inside the envelope's Body.
+    ''' </summary>
+    Private Function BeginEnvelope(ByVal stream As IO.Stream) As XmlWriter
+        Dim settings As New XmlWriterSettings()
+        Dim w As XmlWriter
+
+        settings.Encoding = New Text.UTF8Encoding(False)
+        w = XmlWriter.Create(stream, settings)
         w.WriteStartElement("soap", "Envelope", SOAP_NS)
         w.WriteAttributeString("xmlns", "soapenc", Nothing, SOAPENC_NS)
         w.WriteAttributeString("xmlns", "tns", Nothing, TNS)
@@ -197,7 +203,8 @@ Public Class CWebService
         w.WriteAttributeString("xmlns", "xsd", Nothing, "http://www.w3.org/2001/XMLSchema")
         w.WriteStartElement("soap", "Body", SOAP_NS)
         w.WriteAttributeString("soap", "encodingStyle", SOAP_NS, SOAPENC_NS)
-    End Sub
+        Return w
+    End Function
 
     ''' <summary>
     ''' Starts the return element as an encoded array (without arrayType the client reads Nothing).
