@@ -9,6 +9,8 @@ Partial Class CMainForm
             If Not (components Is Nothing) Then
                 components.Dispose()
             End If
+            ' Mono's NotifyIcon does not join the container it is given.
+            m_notifyIcon.Dispose()
         End If
         MyBase.Dispose(disposing)
     End Sub
