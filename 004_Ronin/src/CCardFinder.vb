@@ -137,6 +137,12 @@ Public Class CCardFinder
 		' Contents are rebuilt every time the window becomes visible, so reopening it always shows
 		' the current card.
 		If Visible = True Then
+			' Mono drops the above state of a hidden window, so it is set again
+			If TopMost = True Then
+				TopMost = False
+				TopMost = True
+			End If
+
 			' Set the card
 			RefreshContents()
 		End If
