@@ -13,6 +13,9 @@ Imports Ronin
 Public Class DesktopTests
     Implements IDisposable
 
+    ' the step of the exit test that a process of its own runs
+    Private Const EXIT_STEP As String = "RONIN_TEST_EXIT_STEP"
+
     Private ReadOnly m_log As String = Path.GetTempFileName()
     Private ReadOnly m_path As String = Environment.GetEnvironmentVariable("PATH")
     Private ReadOnly m_version As String = GetType(CAbout).Assembly.GetName().Version.ToString(3)
@@ -122,33 +125,35 @@ Public Class DesktopTests
     End Sub
 
     ''' <summary>
+    ''' Starts a program of the user's desktop (window manager, tray host) on the display.
+    ''' </summary>
+    Private Function StartDesktop(ByVal name As String) As Process
+        Dim info As New ProcessStartInfo(name)
+        info.UseShellExecute = False
+        StartDesktop = Process.Start(info)
+        Threading.Thread.Sleep(3000)
+    End Function
+
+    ''' <summary>
     ''' Minimising needs a window manager (openbox); Mono reports a minimise that the program asks
     ''' for itself with no Resize, so the test raises the one a user's minimise brings.
     ''' </summary>
     <Fact>
     Public Sub Tray_HidesWhenMinimizedAndOpens()
-        Using manager As Process = Process.Start(New ProcessStartInfo("openbox") With {.UseShellExecute = False})
-            Threading.Thread.Sleep(3000)
+        Using manager As Process = StartDesktop("openbox")
             Try
                 RunMain(True, Sub(form)
                                   Dim hide As MenuItem = Part(Of MenuItem)(form, "m_contextHideMin")
-                                  Dim pumpUntil As Action(Of Func(Of Boolean), Integer) =
-                                      Sub(done, seconds)
-                                          Dim deadline As Date = Date.Now.AddSeconds(seconds)
-                                          While Not done() AndAlso Date.Now < deadline
-                                              Application.DoEvents()
-                                          End While
-                                      End Sub
                                   hide.PerformClick()
                                   Try
                                       form.WindowState = FormWindowState.Minimized
-                                      pumpUntil(Function() form.WindowState = FormWindowState.Minimized, 5)
+                                      PumpUntil(Function() form.WindowState = FormWindowState.Minimized, 5)
                                       Raise(form, "OnResize", EventArgs.Empty)
                                       Assert.False(form.Visible)
                                       ' as a user reaches the tray icon, after the window manager has hidden it
-                                      pumpUntil(Function() False, 1)
+                                      PumpUntil(Function() False, 1)
                                       Part(Of MenuItem)(form, "m_contextOpen").PerformClick()
-                                      pumpUntil(Function() form.WindowState = FormWindowState.Normal, 5)
+                                      PumpUntil(Function() form.WindowState = FormWindowState.Normal, 5)
                                       Assert.True(form.Visible)
                                       Assert.Equal(FormWindowState.Normal, form.WindowState)
                                   Finally
@@ -162,28 +167,69 @@ Public Class DesktopTests
     End Sub
 
     ''' <summary>
-    ''' File > Exit keeps the tab, the split and the open tool windows; the next start opens them.
+    ''' File > Exit on a desktop with a window manager and a tray host, in a process of its own:
+    ''' that process ends at once, and the next one, reading the options from disk, opens the tab,
+    ''' the split, the tool windows and the windows' places that the first left (the restriction
+    ''' list also where it was closed and opened again).
     ''' </summary>
     <Fact>
     Public Sub Exit_KeepsTheLayoutForTheNextStart()
-        Dim split As Single, saved As Object() = Nothing
-        RunMain(True, Sub(form)
-                          Part(Of TabControl)(form, "m_cardListTabs").SelectedIndex = 1
-                          Part(Of MenuItem)(form, "m_toolsFinder").PerformClick()
-                          Part(Of MenuItem)(form, "m_toolsRestrictionList").PerformClick()
-                          Part(Of Control)(form, "m_hsplit").Left += 40
-                          split = CSng(Part(Of Control)(form, "m_leftPanel").Width / form.Width)
-                          Part(Of MenuItem)(form, "m_fileExit").PerformClick()
-                          saved = Layout(New COptions())
-                      End Sub)
+        Dim record As String = AppDomain.CurrentDomain.BaseDirectory & "exit-layout.txt"
+        Dim resList As Func(Of CMainForm, Form) = Function(form) Part(Of Form)(form, "m_resList")
+        Dim split As Func(Of CMainForm, Single) = Function(form) CSng(Part(Of Control)(form, "m_leftPanel").Width / form.Width)
 
-        Assert.Equal(New Object() {1, True, True}, New Object() {saved(1), saved(3), saved(4)})
-        Assert.Equal(CInt(split * 100), CInt(CSng(saved(2)) * 100))
-        RunMain(True, Sub(form)
-                          Assert.Equal(1, Part(Of TabControl)(form, "m_cardListTabs").SelectedIndex)
-                          Assert.True(Part(Of Form)(form, "m_cardFinder").Visible)
-                          Assert.NotNull(Part(Of Form)(form, "m_resList"))
-                          Assert.Equal(CSng(saved(2)), CSng(Part(Of Control)(form, "m_leftPanel").Width / form.Width), 2)
-                      End Sub, layout:=saved)
+        Select Case Environment.GetEnvironmentVariable(EXIT_STEP)
+            Case "exit"
+                RunMain(True, Sub(form)
+                                  Dim toggle As MenuItem = Part(Of MenuItem)(form, "m_toolsRestrictionList")
+                                  Dim left As Rectangle
+                                  Part(Of TabControl)(form, "m_cardListTabs").SelectedIndex = 1
+                                  Part(Of MenuItem)(form, "m_toolsFinder").PerformClick()
+                                  Part(Of Control)(form, "m_hsplit").Left += 40
+                                  form.Location += New Size(60, 40)
+                                  toggle.PerformClick()
+                                  resList(form).Location = New Point(20, 30)
+                                  PumpUntil(Function() False, 2)
+                                  left = resList(form).Bounds
+                                  toggle.PerformClick()
+                                  toggle.PerformClick()
+                                  PumpUntil(Function() resList(form).Bounds = left, 5)
+                                  Assert.Equal(left, resList(form).Bounds)
+                                  File.WriteAllLines(record, {form.Bounds.ToString(), left.ToString(), split(form).ToString()})
+                                  Part(Of MenuItem)(form, "m_fileExit").PerformClick()
+                              End Sub, keep:=True)
+            Case "start"
+                Dim left As String() = File.ReadAllLines(record)
+                RunMain(True, Sub(form)
+                                  PumpUntil(Function() form.Bounds.ToString() = left(0), 5)
+                                  Assert.Equal(left(0), form.Bounds.ToString())
+                                  Assert.Equal(left(1), resList(form).Bounds.ToString())
+                                  Assert.Equal(1, Part(Of TabControl)(form, "m_cardListTabs").SelectedIndex)
+                                  Assert.True(Part(Of Form)(form, "m_cardFinder").Visible)
+                                  Assert.Equal(CSng(left(2)), split(form), 2)
+                              End Sub, layout:=Layout(New COptions()))
+            Case Else
+                Using manager As Process = StartDesktop("openbox"), tray As Process = StartDesktop("trayer")
+                    Try
+                        For Each [step] As String In {"exit", "start"}
+                            Dim info As New ProcessStartInfo("mono", "xunit.console.exe RoninTests.dll -noshadow -method " & GetType(DesktopTests).FullName & ".Exit_KeepsTheLayoutForTheNextStart")
+                            info.UseShellExecute = False
+                            info.RedirectStandardOutput = True
+                            info.WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory
+                            info.EnvironmentVariables(EXIT_STEP) = [step]
+                            Using run As Process = Process.Start(info)
+                                Dim output As Threading.Tasks.Task(Of String) = run.StandardOutput.ReadToEndAsync()
+                                Dim ended As Boolean = run.WaitForExit(30000)
+                                If Not ended Then run.Kill()
+                                Assert.True(ended AndAlso run.ExitCode = 0, [step] & ": " & output.Result)
+                            End Using
+                        Next
+                    Finally
+                        tray.Kill()
+                        manager.Kill()
+                        File.Delete(record)
+                    End Try
+                End Using
+        End Select
     End Sub
 End Class

@@ -17,9 +17,10 @@ Friend Module TestProgram
     ''' Runs CMain.Main (offline or online) and, once the main window shows, the job on its
     ''' thread; then closes it. Any other window shown meanwhile (a message box) goes to onOther.
     ''' The user's settings that the jobs change are put back. layout, as Layout gives it, is the
-    ''' window layout the run starts with (else the first tab, no tool windows).
+    ''' window layout the run starts with (else the first tab, no tool windows). With keep, what the
+    ''' run saved stays.
     ''' </summary>
-    Sub RunMain(ByVal offline As Boolean, ByVal job As Action(Of CMainForm), Optional ByVal onOther As Action(Of Form) = Nothing, Optional ByVal layout As Object() = Nothing)
+    Sub RunMain(ByVal offline As Boolean, ByVal job As Action(Of CMainForm), Optional ByVal onOther As Action(Of Form) = Nothing, Optional ByVal layout As Object() = Nothing, Optional ByVal keep As Boolean = False)
         Dim failure As Exception = Nothing, started As Boolean
         Dim onIdle As EventHandler = _
             Sub()
@@ -57,7 +58,7 @@ Friend Module TestProgram
         main.Start()
         Dim ended As Boolean = main.Join(90000)
         RemoveHandler Application.Idle, onIdle
-        restore(New COptions(), saved)
+        If Not keep Then restore(New COptions(), saved)
         Assert.True(ended, "the main window did not open and close")
         If failure IsNot Nothing Then ExceptionDispatchInfo.Capture(failure).Throw()
     End Sub
@@ -103,6 +104,16 @@ Friend Module TestProgram
     Sub Raise(ByVal target As Control, ByVal method As String, ByVal args As EventArgs)
         target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, New Type() {args.GetType()}, Nothing).Invoke(target, New Object() {args})
         Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' Lets the window system's events reach the program until done, for at most seconds.
+    ''' </summary>
+    Sub PumpUntil(ByVal done As Func(Of Boolean), ByVal seconds As Integer)
+        Dim deadline As Date = Date.Now.AddSeconds(seconds)
+        While Not done() AndAlso Date.Now < deadline
+            Application.DoEvents()
+        End While
     End Sub
 
     Sub Enter(ByVal box As TextBox, ByVal text As String)
