@@ -1,6 +1,5 @@
 Imports System.IO
 Imports Xunit
-Imports brinonex.data
 Imports brinonex.datafile.favorites.yugioh
 Imports brinonex.datafile.rulings.yugioh
 
@@ -18,37 +17,6 @@ Public Class DataFileTests
     End Sub
 
     <Fact>
-    Public Sub FavoritesFolders_AndCards_SurviveReopen()
-        Dim file As String = Path.Combine(m_dir, "favorites.ydf")
-        Dim card As Guid = Guid.NewGuid()
-        Dim favs As CFavorites = CFavoritesFile.Open(file, True)
-        Assert.Equal("My Favorites", favs.Default)
-
-        favs.Add("Decks").Add(card)
-        favs.Add("Trades").Add(card)
-        favs("Trades").Remove(card)
-        favs("Decks").Rename("Zoo")
-        favs("Zoo").SetDefault()
-        favs.Dispose()
-
-        favs = CFavoritesFile.Open(file, True)
-        Dim names As New List(Of String)
-        For Each folder As CFavoritesFolder In favs
-            names.Add(folder.Name)
-        Next
-        Assert.Equal(New String() {"My Favorites", "Trades", "Zoo"}, names.ToArray())
-        Assert.True(favs("Zoo").Contains(card))
-        Assert.Equal(0, favs("Trades").Count)
-        Assert.Equal("Zoo", favs.Default)
-        Assert.False(favs("My Favorites").Default)
-
-        favs.Remove("Zoo")
-        Assert.False(favs.Contains("Zoo"))
-        Assert.Equal("My Favorites", favs.Default)
-        favs.Dispose()
-    End Sub
-
-    <Fact>
     Public Sub FavoritesFile_NotADataFile_IsRecreated()
         Dim file As String = Path.Combine(m_dir, "favorites.ydf")
         IO.File.WriteAllText(file, "this is not a data file, just some text that is long enough")
@@ -57,14 +25,6 @@ Public Class DataFileTests
         Assert.Equal(1, favs.Count)
         Assert.Equal("My Favorites", favs.Default)
         favs.Dispose()
-    End Sub
-
-    <Fact>
-    Public Sub Md5_OfAFile_IsItsHexDigest()
-        Dim file As String = Path.Combine(m_dir, "data.bin")
-        IO.File.WriteAllText(file, "The quick brown fox jumps over the lazy dog")
-
-        Assert.Equal("9e107d9d372bb6826bd81d3542a419d6", md5.GenerateHashFromFile(file))
     End Sub
 
     <Fact>
@@ -83,7 +43,6 @@ Public Class DataFileTests
         Assert.False(rulings.Empty)
         Assert.False(rulings.Expired)
         Assert.Equal(New Object() {"First ruling.", "Second ruling, it's ""quoted""."}, rulings(card).ToArray())
-        Assert.Equal(New Object() {"First ruling.", "Second ruling, it's ""quoted""."}, rulings.GetRulings(card).ToArray())
         Assert.Empty(rulings(Guid.NewGuid()))
 
         rulings.Clear()

@@ -12,19 +12,13 @@ Imports Ronin
 Public Class FavoritesTests
     Implements IDisposable
 
-    Private ReadOnly m_dir As String = Path.Combine(Path.GetTempPath(), "ronin-favs-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly m_saved As String = Environment.GetEnvironmentVariable("XDG_DATA_HOME")
+    Private ReadOnly m_data As New CUserData()
     ''' <summary>Error boxes shown meanwhile; every window but the folder dialogs is closed.</summary>
     Private ReadOnly m_errors As New List(Of String)
     Private m_folderName As String
 
-    Public Sub New()
-        Environment.SetEnvironmentVariable("XDG_DATA_HOME", m_dir)
-    End Sub
-
     Public Sub Dispose() Implements IDisposable.Dispose
-        Environment.SetEnvironmentVariable("XDG_DATA_HOME", m_saved)
-        Directory.Delete(m_dir, True)
+        m_data.Dispose()
     End Sub
 
     ''' <summary>

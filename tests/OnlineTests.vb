@@ -1,14 +1,12 @@
 Imports System.IO
-Imports System.Threading
 Imports System.Windows.Forms
-Imports System.Xml
 Imports Xunit
 Imports Ronin
-Imports ZalreNo.Application.Databases.Yugioh
 
 ''' <summary>
 ''' The program's online jobs against the web service stand-in, reached through http_proxy as the
-''' program's default proxy setting reads it.
+''' program's default proxy setting reads it: the start-up update, the card workspace's rulings and
+''' the offline mode. The user's offline rulings are put aside while they run.
 ''' </summary>
 Public Class OnlineTests
     Implements IDisposable
@@ -16,6 +14,7 @@ Public Class OnlineTests
     Private ReadOnly m_service As New CStandIn()
     Private ReadOnly m_master As String = CDataFileManager.MasterFileName
     Private ReadOnly m_original As Byte() = File.ReadAllBytes(m_master)
+    Private ReadOnly m_data As New CUserData()
 
     Public Sub New()
         Environment.SetEnvironmentVariable("http_proxy", m_service.Proxy.Address.ToString())
@@ -25,21 +24,19 @@ Public Class OnlineTests
         Environment.SetEnvironmentVariable("http_proxy", Nothing)
         File.WriteAllBytes(m_master, m_original)
         m_service.Dispose()
+        m_data.Dispose()
     End Sub
 
     ''' <summary>
     ''' CMain.Main online, answering its message boxes: returns the number of cards the main window
-    ''' lists, and the title of each box in turn. onOffer runs when the update is offered.
+    ''' lists; each box's title and text go to boxes. onOffer runs when the update is offered.
     ''' </summary>
     Private Function RunOnline(ByVal onOffer As Action, ByVal boxes As List(Of String)) As Integer
         Dim cards As Integer = -1
         RunMain(False, Sub(form) cards = Part(Of ListView)(Part(Of CCardListView)(form, "m_cardListView"), "m_listView").Items.Count,
                 Sub(box)
-                    boxes.Add(box.Text)
                     If box.Text = "Update Available" Then onOffer()
-                    For Each button As Button In FindAll(Of Button)(box)
-                        If button.Text.Replace("&", "") = "Yes" OrElse button.Text = "OK" Then button.PerformClick()
-                    Next
+                    Answer(boxes)(box)
                 End Sub)
         Return cards
     End Function
@@ -63,7 +60,7 @@ Public Class OnlineTests
 
         ' offered, downloaded, checked, backed up and loaded
         Assert.Equal(22, RunOnline(Sub() Return, boxes))
-        Assert.Equal(New String() {"Update Available"}, boxes.ToArray())
+        Assert.StartsWith("Update Available: ", Assert.Single(boxes))
         Assert.Equal(m_original, File.ReadAllBytes(Path.ChangeExtension(m_master, ".bak")))
     End Sub
 
@@ -74,38 +71,124 @@ Public Class OnlineTests
 
         ' the served file changes again after the offer
         Assert.Equal(21, RunOnline(Sub() File.AppendAllText(m_service.Registry, " "), boxes))
-        Assert.Equal(New String() {"Update Available", "Update Operation Failed"}, boxes.ToArray())
+        Assert.Equal(New String() {"Update Available", "Update Operation Failed"}, boxes.Select(Function(b) b.Remove(b.IndexOf(":"))))
         Assert.Equal(m_original, File.ReadAllBytes(m_master))
     End Sub
 
+    ''' <summary>
+    ''' A card chosen in the Cards list shows its stats, text and the rulings the service answers,
+    ''' and its context menu copies them; with the service gone the download fails, and the status
+    ''' bar's error, double-clicked, tells why.
+    ''' </summary>
     <Fact>
-    Public Sub OfflineDownload_StoresEveryRulingOfAKnownCard()
-        Dim file As String = Path.Combine(Path.GetTempPath(), "ronin-tests-" & Guid.NewGuid().ToString("N") & ".orl")
-        Dim db As New CDatabase(m_master)
-        Dim served As New XmlDocument()
-        Dim known As Integer = 0
-        db.Open(False)
-        served.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "rulings.xml"))
-        CGlobals.Options = New COptions()
-        CGlobals.Rulings = brinonex.datafile.rulings.yugioh.CRulingsFile.Open(file, True)
-        Try
-            Assert.Equal(DialogResult.OK, New COfflineRulingsDownload(db, True).ShowDialog())
+    Public Sub CardWorkspace_ShowsTheServicesRulings_CopiesThem_AndTellsAFailedDownload()
+        Dim boxes As New List(Of String)
+        Dim bullet As String = CGlobals.BulletChar
+        RunMain(False, Sub(form)
+                           Dim workspace As CCardWorkspace = Part(Of CCardWorkspace)(form, "m_cardWorkspace")
+                           Dim rulings As Control = Part(Of Control)(workspace, "m_rulings")
+                           Dim writeIn As TextBox = Part(Of TextBox)(Part(Of CCardListView)(form, "m_cardListView"), "m_writeIn")
+                           Dim copied As Func(Of String, String) =
+                               Function(item)
+                                   Part(Of MenuItem)(workspace, item).PerformClick()
+                                   Return Clipboard.GetText().Replace(vbCr, "")
+                               End Function
+                           Dim data As String = "Ashen Lantern Keeper" & vbLf & "Effect Monster (Spellcaster / FIRE / 4 Stars / ATK 1500 / DEF 1000)" & vbLf & vbLf &
+                                                "Once per turn: draw 1 card, then discard 1 card." & vbLf
+                           Dim served As String = bullet & " If you have no card in your hand after drawing, you still discard the drawn card." & vbLf & vbLf &
+                                                  bullet & " The effect can be used in the turn this card is summoned."
 
-            For Each card As XmlElement In served.SelectNodes("/rulings/card")
-                Dim id As Guid = db.LookupCardID(card.GetAttribute("name"))
-                Dim expected As New List(Of String)
-                For Each ruling As XmlNode In card.SelectNodes("ruling")
-                    expected.Add(ruling.InnerText)
-                Next
-                If id <> Guid.Empty Then
-                    known += 1
-                    Assert.Equal(expected.ToArray(), CGlobals.Rulings.GetRulings(id).ToArray())
-                End If
-            Next
-            Assert.InRange(known, 2, served.SelectNodes("/rulings/card").Count - 1)
-        Finally
-            CGlobals.Rulings.Dispose()
-            IO.File.Delete(file)
-        End Try
+                           Enter(writeIn, "Ashen Lantern Keeper")
+                           PumpUntil(Function() rulings.Text <> "Downloading...", 30)
+                           Assert.Equal(served, rulings.Text.Replace(vbCr, ""))
+                           Assert.Equal(data, copied("m_copyData"))
+                           Assert.Equal(served, copied("m_copyRulings"))
+                           Assert.Equal(data & vbLf & served, copied("m_copyAll"))
+                           Enter(writeIn, "Quiet Harvest")
+                           PumpUntil(Function() rulings.Text <> "Downloading...", 30)
+                           Assert.Equal(bullet & " There are no published rulings for ""Quiet Harvest"".", rulings.Text)
+
+                           m_service.Dispose()
+                           Enter(writeIn, "Copperwing Drake")
+                           PumpUntil(Function() rulings.Text <> "Downloading...", 60)
+                           Assert.Equal("Error(s) occurred during download.", rulings.Text)
+                           Raise(Part(Of StatusBar)(form, "m_statusBar"), "OnDoubleClick", EventArgs.Empty)
+                       End Sub, Answer(boxes))
+
+        Assert.Equal("Network Error: [System.Web.Services]" & vbCrLf & vbCrLf & "Error: ConnectFailure (Connection refused)", Assert.Single(boxes))
+    End Sub
+
+    ''' <summary>
+    ''' File > Enable Offline Mode downloads every ruling into the offline file: the flag tells
+    ''' when they expire and a card shows its stored rulings; Enable Online Mode takes the flag away.
+    ''' </summary>
+    <Fact>
+    Public Sub OfflineMode_StoresEveryRuling_ACardShowsThem_OnlineModeAgain()
+        Dim boxes As New List(Of String)
+        Dim bullet As String = CGlobals.BulletChar
+        RunMain(False, Sub(form)
+                           Dim mode As MenuItem = Part(Of MenuItem)(form, "m_fileMenuMode")
+                           Dim flag As Control = Part(Of Control)(form, "m_offlineModeFlag")
+                           Dim rulings As Control = Part(Of Control)(Part(Of CCardWorkspace)(form, "m_cardWorkspace"), "m_rulings")
+                           Dim writeIn As TextBox = Part(Of TextBox)(Part(Of CCardListView)(form, "m_cardListView"), "m_writeIn")
+
+                           mode.PerformClick()
+                           Assert.True(flag.Visible AndAlso CGlobals.Options.Startup.OfflineMode)
+                           Assert.Equal("Offline Mode [Expires " & Date.Now.AddDays(5).ToString("dd MMMM") & "]", flag.Text)
+                           Assert.Equal("Enable &Online Mode", mode.Text)
+                           Enter(writeIn, "Stormcrown Hydra")
+                           Assert.Equal(bullet & " The destroyed card is chosen when the effect resolves." & vbLf & vbLf &
+                                        bullet & " If there is no other card on the field, Stormcrown Hydra can destroy itself.", rulings.Text.Replace(vbCr, ""))
+                           Enter(writeIn, "Quiet Harvest")
+                           Assert.Equal(bullet & " There are no stored offline rulings for ""Quiet Harvest"".", rulings.Text)
+
+                           mode.PerformClick()
+                           Assert.False(flag.Visible OrElse CGlobals.Options.Startup.OfflineMode)
+                           Assert.Equal("Enable &Offline Mode", mode.Text)
+                       End Sub, Answer(boxes))
+
+        Assert.Empty(boxes)
+    End Sub
+
+    ''' <summary>
+    ''' Offline rulings past their five days, or read with the clock set back, are deleted when a
+    ''' card asks for them, and the user is told why.
+    ''' </summary>
+    <Theory>
+    <InlineData(-6 * 24, "Offline Rulings Expired")>
+    <InlineData(7, "System Clock Altered")>
+    Public Sub OfflineMode_ExpiredRulingsOrAClockSetBack_AreDeletedAndTold(ByVal hoursAgo As Integer, ByVal title As String)
+        Dim boxes As New List(Of String)
+        Dim file As brinonex.datafile.rulings.yugioh.CRulings = brinonex.datafile.rulings.yugioh.CRulingsFile.Open(CDataFileManager.RulingsFileName, True)
+        file.Timestamp = Date.Now.AddHours(hoursAgo)
+        file.SetRulings(OpenRegistry().LookupCardID("Stormcrown Hydra"), New ArrayList({"A stored ruling."}))
+        file.Dispose()
+
+        RunMain(True, Sub(form)
+                          Dim rulings As Control = Part(Of Control)(Part(Of CCardWorkspace)(form, "m_cardWorkspace"), "m_rulings")
+                          ' clicked (a message box shown from DoEvents gets no Idle under Mono, so no answer)
+                          ClickCard(form, "Stormcrown Hydra")
+                          Assert.Equal(CGlobals.BulletChar & " There are no stored offline rulings for ""Stormcrown Hydra"".", rulings.Text)
+                          Assert.Equal("Offline Mode [Rulings Expired]", Part(Of Control)(form, "m_offlineModeFlag").Text)
+                          Assert.True(CGlobals.Rulings.Empty)
+                      End Sub, Answer(boxes))
+
+        Assert.StartsWith(title & ": ", Assert.Single(boxes))
+    End Sub
+
+    ''' <summary>
+    ''' With the service out of reach, start-up tells of the network problem and runs offline.
+    ''' </summary>
+    <Fact>
+    Public Sub StartUp_ServiceOutOfReach_TellsTheNetworkProblem_AndRunsOffline()
+        Dim boxes As New List(Of String)
+        m_service.Dispose()
+
+        RunMain(False, Sub(form)
+                           Assert.True(CGlobals.Options.Startup.OfflineMode)
+                           Assert.True(Part(Of Control)(form, "m_offlineModeFlag").Visible)
+                       End Sub, Answer(boxes))
+
+        Assert.StartsWith("RONIN: Network problems are preventing RONIN from communicating over the Internet.", Assert.Single(boxes))
     End Sub
 End Class

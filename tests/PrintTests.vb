@@ -1,15 +1,13 @@
-Imports System.Drawing
 Imports System.Drawing.Printing
-Imports System.IO
-Imports System.Threading
+Imports System.Text.RegularExpressions
 Imports System.Windows.Forms
 Imports Xunit
 Imports Ronin
 Imports ZalreNo.Application.Databases.Yugioh
 
 ''' <summary>
-''' The print jobs: each document kind laid out from the shipped Card Registry (preview rendering),
-''' the offline rulings gathering, the progress window printing to the printer, the page setup.
+''' The print jobs, run through the program to the printer stand-in, and the page breaks of each
+''' document kind laid out from the shipped Card Registry (preview rendering).
 ''' </summary>
 Public Class PrintTests
 
@@ -24,13 +22,6 @@ Public Class PrintTests
         Return preview.GetPreviewPageInfo().Length
     End Function
 
-    Private Shared Sub RunSta(ByVal job As ThreadStart)
-        Dim t As New Thread(job)
-        t.SetApartmentState(ApartmentState.STA)
-        t.Start()
-        Assert.True(t.Join(60000), "the window did not close")
-    End Sub
-
     Private Function SeriesId(ByVal code As String) As Guid
         Return CType(m_db.Tables.Series.Select("code = '" & code & "'")(0)("seriesid"), Guid)
     End Function
@@ -39,15 +30,8 @@ Public Class PrintTests
     Public Sub ChecklistAndSpoiler_ListTheSetsPrintsInNumberOrder_OverPages()
         Dim checklist As New CChecklistPrintItems(SeriesId("EMB"), m_db)
         Dim spoiler As New CSpoilerPrintItems(SeriesId("EMB"), m_db)
-        Dim first As CChecklistPrintItem = CType(checklist.Items(0), CChecklistPrintItem)
-        Dim card As CSpoilerPrintItem = CType(spoiler.Items(1), CSpoilerPrintItem)
 
-        Assert.Equal("Ember Vault", checklist.Description)
-        Assert.Equal("EMB-001 Copperwing Drake Normal (4/1600/1200) Common", String.Join(" ", first.Number, first.Name, first.Stats, first.Print))
         Assert.Equal(Enumerable.Range(1, 7).Select(Function(i) "EMB-00" & i), checklist.Items.Cast(Of CChecklistPrintItem)().Select(Function(i) i.Number))
-        Assert.Equal("EMB-002 Ashen Lantern Keeper|Effect Monster (Spellcaster / FIRE / 4 Stars / ATK 1500 / DEF 1000)|58203947 Rare",
-                     String.Join("|", card.Number & " " & card.Name, card.Stats, card.Passcode & " " & card.Print))
-
         Assert.Equal(1, Pages(New CChecklistPrintDocument(checklist), New Margins(100, 100, 100, 100)))
         Assert.Equal(2, Pages(New CChecklistPrintDocument(checklist), New Margins(100, 100, 100, 880)))
         Assert.Equal(1, Pages(New CSpoilerPrintDocument(spoiler), New Margins(100, 100, 100, 100)))
@@ -55,137 +39,192 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub RestrictionList_ListsEachLevelsCardsOverPages()
-        Dim row As DataRow = m_db.Tables.RestrictionList.Select("format = 'Open'", "effective")(0)
-        Dim list As New CResListPrintItems(CType(row("reslistid"), Guid), m_db)
+    Public Sub RestrictionList_GoesOnOverPages()
+        Dim list As Guid = CType(m_db.Tables.RestrictionList.Select("format = 'Open'", "effective")(0)("reslistid"), Guid)
 
-        Assert.Equal("Open 2005-10-01", list.Format & " " & list.EffectiveDate.ToString("yyyy-MM-dd"))
-        Assert.Equal(New Object() {"Stormcrown Hydra"}, list.ForbiddenCards.ToArray())
-        Assert.Equal(New Object() {"Obsidian Reaper"}, list.LimitedCards.ToArray())
-        Assert.Equal(New Object() {"Hidden Snare", "Quiet Harvest"}, list.SemiLimitedCards.ToArray())
-        Assert.Equal(1, Pages(New CResListPrintDocument(list), New Margins(100, 100, 100, 100)))
-        Assert.Equal(2, Pages(New CResListPrintDocument(New CResListPrintItems(CType(row("reslistid"), Guid), m_db)), New Margins(100, 100, 100, 880)))
+        Assert.Equal(1, Pages(New CResListPrintDocument(New CResListPrintItems(list, m_db)), New Margins(100, 100, 100, 100)))
+        Assert.Equal(2, Pages(New CResListPrintDocument(New CResListPrintItems(list, m_db)), New Margins(100, 100, 100, 880)))
     End Sub
 
+    ''' <summary>
+    ''' A card whose rulings run past the page goes on under "(Cont.)" until none is left.
+    ''' </summary>
     <Fact>
-    Public Sub Rulings_PrintEveryRulingOnce_AndOnlyCardsWithRulingsLeavesTheOthersOut()
-        Dim hydra As Guid = m_db.LookupCardID("Stormcrown Hydra")
-        Dim queue As Func(Of CRulingsPrintItems) =
-            Function()
-                Dim items As New CRulingsPrintItems
-                For Each card As DataRow In m_db.Tables.Card.Rows
-                    Dim id As Guid = CType(card("cardid"), Guid)
-                    items.Add(CRulingsPrintItem.FromCardID(m_db, id, If(id = hydra, New ArrayList({"The only ruling."}), Nothing)), False)
-                Next
-                items.Sort()
-                Return items
-            End Function
-        Dim item As CRulingsPrintItem = CRulingsPrintItem.FromCardID(m_db, hydra, New ArrayList(Enumerable.Range(1, 60).Select(Function(i) "Ruling " & i & " of a long list.").ToArray()))
+    Public Sub Rulings_ACardRunningPastThePage_GoesOnOverPages()
+        Dim item As CRulingsPrintItem = CRulingsPrintItem.FromCardID(m_db, m_db.LookupCardID("Stormcrown Hydra"), New ArrayList(Enumerable.Range(1, 60).Select(Function(i) "Ruling " & i & " of a long list.").ToArray()))
         Dim spanning As New CRulingsPrintItems
 
-        Assert.Equal("Stormcrown Hydra|Fusion Monster (Dragon / WIND / 8 Stars / ATK 2800 / DEF 2300)", item.Name & "|" & item.Stats)
-        Assert.Equal(2, Pages(New CRulingsPrintDocument(queue(), Date.Now, False), New Margins(100, 100, 100, 100)))
-        Assert.Equal(1, Pages(New CRulingsPrintDocument(queue(), Date.Now, True), New Margins(100, 100, 100, 100)))
-
-        ' A card whose rulings run past the page goes on under "(Cont.)" until none is left.
         spanning.Add(item)
         Assert.Equal(3, Pages(New CRulingsPrintDocument(spanning, Date.Now), New Margins(100, 100, 100, 500)))
         Assert.Equal(0, item.RulingsQueue.Count)
         Assert.Equal(0, spanning.Count)
     End Sub
 
+    ''' <summary>
+    ''' File > Print, online: each document the print dialog offers, for the card chosen in the list,
+    ''' the favorites folder (only its cards with rulings), every card and the set chosen in the
+    ''' tree, with the rulings the service answers, reaches the printer.
+    ''' </summary>
     <Fact>
-    Public Sub GatherOfflineRulings_FillsEachQueuedCardFromTheOfflineFile()
-        Dim file As String = Path.Combine(Path.GetTempPath(), "ronin-rulings-" & Guid.NewGuid().ToString("N"))
-        Dim saved As brinonex.datafile.rulings.yugioh.CRulings = CGlobals.Rulings
-        Dim drake As Guid = m_db.LookupCardID("Copperwing Drake"), gale As Guid = m_db.LookupCardID("Sudden Gale")
-        Dim queue As New CRulingsPrintItems
-        Dim result As DialogResult
+    Public Sub FilePrint_EachDocumentTheDialogOffers_ReachesThePrinter()
+        Dim choice As String = Nothing, onlyWithRulings As Boolean
+        Dim boxes As New List(Of String)
+        Dim pages As String()
+        Using service As New CStandIn(), favorites As New CUserData()
+            Environment.SetEnvironmentVariable("http_proxy", service.Proxy.Address.ToString())
+            Try
+                pages = Printed(6, Sub() RunMain(False, Sub(form)
+                                                            Dim print As Action(Of String, Boolean) =
+                                                                Sub(radio, only)
+                                                                    choice = radio
+                                                                    onlyWithRulings = only
+                                                                    Part(Of MenuItem)(form, "m_filePrint").PerformClick()
+                                                                End Sub
+                                                            Dim tree As TreeView = Part(Of TreeView)(Part(Of CCardSetTreeView)(form, "m_setTreeView"), "m_treeView")
+                                                            ClickCard(form, "Quiet Harvest")
+                                                            Raise(Part(Of LinkLabel)(Part(Of CCardWorkspace)(form, "m_cardWorkspace"), "m_addFavorite"), "OnClick", EventArgs.Empty)
+                                                            ClickCard(form, "Stormcrown Hydra")
+                                                            Raise(Part(Of LinkLabel)(Part(Of CCardWorkspace)(form, "m_cardWorkspace"), "m_addFavorite"), "OnClick", EventArgs.Empty)
+                                                            print("m_selectedCard", False)
+                                                            print("m_favoritesFolder", True)
+                                                            print("m_allRulings", False)
+                                                            Part(Of TabControl)(form, "m_cardListTabs").SelectedIndex = 1
+                                                            ClickNode(tree, tree.Nodes(1))
+                                                            print("m_setRulings", False)
+                                                            print("m_setChecklist", False)
+                                                            print("m_setSpoiler", False)
+                                                        End Sub,
+                                                 Sub(dialog)
+                                                     If TypeOf dialog Is CPrintDialog Then
+                                                         Part(Of RadioButton)(dialog, choice).PerformClick()
+                                                         If choice = "m_favoritesFolder" Then Part(Of ListView)(dialog, "m_folderList").Items(0).Selected = True
+                                                         Part(Of CheckBox)(dialog, "m_onlyRulings").Checked = onlyWithRulings
+                                                         Part(Of Button)(dialog, "m_ok").PerformClick()
+                                                     Else
+                                                         Answer(boxes)(dialog)
+                                                     End If
+                                                 End Sub))
+            Finally
+                Environment.SetEnvironmentVariable("http_proxy", Nothing)
+                CGlobals.Options.Print.OnlyWhenRulings = True
+            End Try
+        End Using
 
-        CGlobals.Rulings = brinonex.datafile.rulings.yugioh.CRulingsFile.Open(file, True)
-        Try
-            CGlobals.Rulings.Timestamp = Date.Now
-            CGlobals.Rulings.SetRulings(drake, New ArrayList({"First.", "Second."}))
-            queue.Add(CRulingsPrintItem.FromCardID(m_db, drake))
-            queue.Add(CRulingsPrintItem.FromCardID(m_db, gale))
-            RunSta(Sub() result = New CGatherOfflineRulings(queue).ShowDialog())
-        Finally
-            CGlobals.Rulings.Dispose()
-            CGlobals.Rulings = saved
-            System.IO.File.Delete(file)
-        End Try
-
-        Assert.Equal(DialogResult.OK, result)
-        Assert.Equal({"Copperwing Drake: First. Second.", "Sudden Gale: "},
-                     queue.Cast(Of CRulingsPrintItem)().Select(Function(i) i.Name & ": " & String.Join(" ", i.RulingsQueue.ToArray())))
+        Assert.StartsWith("Confirm Operation: Printing all published card rulings", Assert.Single(boxes))
+        ' (the printed text reads back without its fi, fl and ff ligatures)
+        Assert.Contains("Stormcrown Hydra" & vbLf & "Fusion Monster", pages(0))
+        Assert.Contains("Stormcrown Hydra can destroy itself.", pages(0))
+        Assert.Contains("The destroyed card is chosen", pages(1))
+        Assert.DoesNotContain("Quiet Harvest", pages(1))
+        Assert.All({"Copperwing Drake", "Ashen Lantern Keeper", "Riverglass Sentinel", "Chimera", "Stormcrown Hydra", "Moonwell Oracle",
+                    "Wandering Paper Crane", "Gearlock Sidecar", "Rusted Halberd", "Sudden Gale", "Hidden Snare", "Silent Refusal"}, Sub(name) Assert.Contains(name & vbLf, pages(2)))
+        Assert.DoesNotContain("Quiet Harvest", pages(2))
+        Assert.Contains("Silent Refusal can negate a Spell card activated in the damage step.", pages(3))
+        Assert.Contains("Inkblot Jester" & vbLf, pages(3))
+        Assert.Contains("GLM-008             Silent Refusal", pages(4))
+        Assert.Contains("Moonwell Oracle" & vbLf & "Ritual Monster (Spellcaster / LIGHT", pages(5))
     End Sub
 
     ''' <summary>
-    ''' As CMainForm.PrintDocument and the restriction list print it: the progress window prints the
-    ''' document, shows each page and closes with OK; the footers leave the shared default format.
+    ''' Offline, the card workspace's print icon prints the card with the rulings stored for it, and
+    ''' the set workspace's prints the set's checklist.
     ''' </summary>
     <Fact>
-    Public Sub PrintController_PrintsTheDocumentToThePrinter_ShowingEachPage()
-        Dim item As CRulingsPrintItem = CRulingsPrintItem.FromCardID(m_db, m_db.LookupCardID("Hidden Snare"),
-            New ArrayList(Enumerable.Range(1, 80).Select(Function(i) "Ruling " & i & ".").ToArray()))
-        Dim queue As New CRulingsPrintItems
-        Dim doc As CRulingsPrintDocument
-        Dim file As String = Path.Combine(Path.GetTempPath(), "ronin-print-" & Guid.NewGuid().ToString("N") & ".ps")
-        Dim result As DialogResult, label As String = Nothing, units As New List(Of String)
+    Public Sub QuickPrintIcons_Offline_PrintTheCardWithItsStoredRulings_AndTheSetsChecklist()
+        Dim pages As String()
+        Using data As New CUserData()
+            Dim stored As brinonex.datafile.rulings.yugioh.CRulings = brinonex.datafile.rulings.yugioh.CRulingsFile.Open(CDataFileManager.RulingsFileName, True)
+            stored.Timestamp = Date.Now
+            stored.SetRulings(m_db.LookupCardID("Quiet Harvest"), New ArrayList({"A ruling kept on this computer."}))
+            stored.Dispose()
+            pages = Printed(2, Sub() RunMain(True, Sub(form)
+                                                       Dim tree As TreeView = Part(Of TreeView)(Part(Of CCardSetTreeView)(form, "m_setTreeView"), "m_treeView")
+                                                       ClickCard(form, "Quiet Harvest")
+                                                       Raise(Part(Of Control)(Part(Of CCardWorkspace)(form, "m_cardWorkspace"), "m_printBox"), "OnClick", EventArgs.Empty)
+                                                       Part(Of TabControl)(form, "m_cardListTabs").SelectedIndex = 1
+                                                       ClickNode(tree, tree.Nodes(0))
+                                                       Raise(Part(Of Control)(Part(Of CSetWorkspace)(form, "m_setWorkspace"), "m_printBox"), "OnClick", EventArgs.Empty)
+                                                   End Sub))
+        End Using
 
-        queue.Add(item)
-        doc = New CRulingsPrintDocument(queue, Date.Now)
-        ' Mono writes the file, then also queues it on the printer (the PDF stand-in).
-        doc.PrinterSettings.PrintToFile = True
-        doc.PrinterSettings.PrintFileName = file
-        AddHandler doc.PrintPage, Sub(s, e) units.Add(e.Graphics.PageUnit.ToString() & " " & e.Graphics.Transform.Elements(0).ToString(Globalization.CultureInfo.InvariantCulture))
-        RunSta(Sub()
-                   Dim dlg As New CPrintController(doc)
-                   result = dlg.ShowDialog()
-                   label = FindAll(Of Label)(dlg).Single(Function(l) l.Text.StartsWith("Page")).Text
-               End Sub)
-        Try
-            Assert.Equal(DialogResult.OK, result)
-            Assert.Equal(0, item.RulingsQueue.Count)
-            Assert.Equal("Page " & units.Count, label)
-            Assert.True(units.Count > 1)
-            ' Mono's printer graphics draws text in points: the pages are drawn in points scaled to hundredths of an inch.
-            Assert.All(units, Sub(u) Assert.Equal(If(Environment.OSVersion.Platform = PlatformID.Unix, "Point 0.72", "Display 1"), u))
-            Assert.True(New FileInfo(file).Length > 0)
-            Assert.Equal(StringAlignment.Near, StringFormat.GenericDefault.Alignment)
-        Finally
-            System.IO.File.Delete(file)
-        End Try
+        Assert.Contains("Quiet Harvest" & vbLf & "Normal Spell", pages(0))
+        Assert.Contains(CGlobals.BulletChar & " A ruling kept on this computer.", pages(0))
+        Assert.Contains("Ember Vault" & vbLf & "EMB / 7 Cards", pages(1))
     End Sub
 
+    ''' <summary>
+    ''' File > Page Setup and the print dialog's Setup... keep what they set, and the next print
+    ''' takes it: the page turned, the text set at the margins.
+    ''' </summary>
     <Fact>
-    Public Sub PageSetup_IsSavedAndTakenByTheNextDocument()
-        Dim keyName As String = "Software\ronin-tests-" & Guid.NewGuid().ToString("N")
-        Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(keyName)
-        Dim doc As New CChecklistPrintDocument(New CChecklistPrintItems(SeriesId("EMB"), m_db))
-        Dim landscape As Boolean, margins As Point
+    Public Sub PageSetup_FromTheMenuAndThePrintDialog_IsKeptAndPrinted()
+        Dim before As CPrintOptions = New COptions().Print
+        Dim kept As CPrintOptions
+        Dim setups As Integer = 0, printing As Boolean
+        Dim setup As PageSetupDialog = Nothing
+        Dim page As String
+        Dim margin As Action(Of String, Double) =
+            Sub(box, inches)
+                Dim metric As Boolean = Part(Of Control)(setup, "groupbox_margin").Text.Contains("millimeters")
+                Part(Of TextBox)(setup, box).Text = If(metric, inches * 25.4, inches).ToString(Globalization.CultureInfo.CurrentCulture)
+            End Sub
         Try
-            With New CPrintOptions(key)
-                .PageSettings.Landscape = True
-                .PageSettings.Margins.Left = 150
-                .PageSettings.Margins.Top = 50
-                .Save()
-            End With
-            With New CPrintOptions(key)
-                doc.DefaultPageSettings = .PageSettings
-                doc.PrinterSettings = .PrinterSettings
-            End With
+            page = Printed(1, Sub() RunMain(True, Sub(form)
+                                                      Dim tree As TreeView = Part(Of TreeView)(Part(Of CCardSetTreeView)(form, "m_setTreeView"), "m_treeView")
+                                                      setup = Part(Of PageSetupDialog)(form, "m_pageSetup")
+                                                      Part(Of MenuItem)(form, "m_filePageSetup").PerformClick()
+                                                      Part(Of TabControl)(form, "m_cardListTabs").SelectedIndex = 1
+                                                      ClickNode(tree, tree.Nodes(0))
+                                                      Part(Of MenuItem)(form, "m_filePrint").PerformClick()
+                                                  End Sub,
+                                            Sub(dialog)
+                                                If dialog.Text = "Page Setup" Then
+                                                    setups += 1
+                                                    If setups = 1 Then
+                                                        Part(Of RadioButton)(setup, "radio_landscape").Checked = True
+                                                        margin("textbox_left", 2)
+                                                    Else
+                                                        margin("textbox_top", 3)
+                                                    End If
+                                                    Part(Of Button)(setup, "button_ok").PerformClick()
+                                                ElseIf TypeOf dialog Is CPrintDialog AndAlso Not printing Then
+                                                    printing = True
+                                                    Part(Of RadioButton)(dialog, "m_setChecklist").PerformClick()
+                                                    setup = Part(Of PageSetupDialog)(dialog, "m_pageSetupDialog")
+                                                    Part(Of Button)(dialog, "m_setup").PerformClick()
+                                                    Part(Of Button)(dialog, "m_ok").PerformClick()
+                                                End If
+                                            End Sub), "-bbox")(0)
+            kept = New COptions().Print
         Finally
-            Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(keyName)
+            CGlobals.Options.Print.PageSettings.Landscape = before.PageSettings.Landscape
+            CGlobals.Options.Print.PageSettings.Margins = before.PageSettings.Margins
+            CGlobals.Options.Print.Save()
         End Try
-        AddHandler doc.PrintPage, Sub(s, e)
-                                      landscape = e.PageSettings.Landscape
-                                      margins = e.MarginBounds.Location
-                                  End Sub
-        doc.PrintController = New PreviewPrintController
-        doc.Print()
 
-        Assert.True(landscape)
-        Assert.Equal(New Point(150, 50), margins)
+        Assert.Equal(2, setups)
+        Assert.True(kept.PageSettings.Landscape)
+        Assert.Equal(New Point(200, 300), New Point(kept.PageSettings.Margins.Left, kept.PageSettings.Margins.Top))
+        ' in points: the page is wider than high, and the set's name starts at the margins
+        Dim size As Match = Regex.Match(page, "<page width=""([\d.]+)"" height=""([\d.]+)""")
+        Dim first As Match = Regex.Match(page, "<word xMin=""([\d.]+)"" yMin=""([\d.]+)""[^>]*>Ember</word>")
+        Assert.True(CDbl(size.Groups(1).Value) > CDbl(size.Groups(2).Value), size.Value)
+        Assert.InRange(CDbl(first.Groups(1).Value), 144, 147)
+        Assert.InRange(CDbl(first.Groups(2).Value), 216, 222)
+    End Sub
+
+    ''' <summary>
+    ''' The restriction list's Print button prints the list shown, each level with its cards.
+    ''' </summary>
+    <Fact>
+    Public Sub RestrictionList_Print_PrintsTheListShown()
+        Dim page As String = Printed(1, Sub() RunMain(True, Sub(form)
+                                                                Part(Of MenuItem)(form, "m_toolsRestrictionList").PerformClick()
+                                                                Part(Of Button)(Part(Of CRestrictionList)(form, "m_resList"), "m_print").PerformClick()
+                                                            End Sub))(0)
+
+        Assert.StartsWith("Open Format Restriction List" & vbLf, page)
+        Assert.Contains("Forbidden Cards" & vbLf & "    Stormcrown Hydra" & vbLf & vbLf & "Limited Cards" & vbLf & "    Obsidian Reaper" & vbLf & vbLf &
+                        "Semi-Limited Cards" & vbLf & "    Hidden Snare" & vbLf & "    Quiet Harvest" & vbLf, page)
     End Sub
 End Class

@@ -1,9 +1,12 @@
+Imports System.IO
+Imports System.Net
 Imports System.Reflection
 Imports System.Runtime.ExceptionServices
 Imports System.Threading
 Imports System.Windows.Forms
 Imports Xunit
 Imports Ronin
+Imports Ronin.WebServiceStandIn
 
 ' The program's windows and its Shared state (CGlobals) are used by one test at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -107,6 +110,18 @@ Friend Module TestProgram
     End Sub
 
     ''' <summary>
+    ''' Records each message box's title and text, then answers it with Yes or OK; the progress
+    ''' windows go on by themselves.
+    ''' </summary>
+    Function Answer(ByVal boxes As List(Of String)) As Action(Of Form)
+        Return Sub(box)
+                   If box.GetType().Name <> "MessageBoxForm" Then Return
+                   boxes.Add(box.Text & ": " & Part(Of String)(box, "msgbox_text"))
+                   FindAll(Of Button)(box).First(Function(b) b.Text.Replace("&", "") = "Yes" OrElse b.Text = "OK").PerformClick()
+               End Sub
+    End Function
+
+    ''' <summary>
     ''' Lets the window system's events reach the program until done, for at most seconds.
     ''' </summary>
     Sub PumpUntil(ByVal done As Func(Of Boolean), ByVal seconds As Integer)
@@ -114,6 +129,48 @@ Friend Module TestProgram
         While Not done() AndAlso Date.Now < deadline
             Application.DoEvents()
         End While
+    End Sub
+
+    ''' <summary>
+    ''' Runs job and returns the text of the count documents it printed, in turn, as pdftotext reads
+    ''' it with the reading options: the printer stand-in writes each print job as a PDF file in
+    ''' ~/PDF, a little after the program has sent it.
+    ''' </summary>
+    Function Printed(ByVal count As Integer, ByVal job As Action, Optional ByVal reading As String = "-layout") As String()
+        Dim folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim known As String() = If(Directory.Exists(folder), Directory.GetFiles(folder), New String() {})
+        Dim texts As New List(Of String)
+        Dim deadline As Date
+
+        job()
+        deadline = Date.Now.AddSeconds(30 + 5 * count)
+        Do
+            texts.Clear()
+            If Directory.Exists(folder) Then
+                For Each pdf As String In Directory.GetFiles(folder).Except(known).OrderBy(Function(f) File.GetLastWriteTime(f))
+                    Dim reader As New ProcessStartInfo("pdftotext", reading & " """ & pdf & """ -")
+                    reader.UseShellExecute = False
+                    reader.RedirectStandardOutput = True
+                    reader.RedirectStandardError = True
+                    Using run As Process = Process.Start(reader)
+                        Dim text As String = run.StandardOutput.ReadToEnd()
+                        run.WaitForExit()
+                        If run.ExitCode = 0 Then texts.Add(text)
+                    End Using
+                Next
+            End If
+            If texts.Count >= count OrElse Date.Now > deadline Then Exit Do
+            Thread.Sleep(500)
+        Loop
+        Assert.Equal(count, texts.Count)
+        Return texts.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Chooses a card in the Cards list, as a click on it does.
+    ''' </summary>
+    Sub ClickCard(ByVal form As CMainForm, ByVal name As String)
+        Part(Of ListView)(Part(Of CCardListView)(form, "m_cardListView"), "m_listView").Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = name).Selected = True
     End Sub
 
     Sub Enter(ByVal box As TextBox, ByVal text As String)
@@ -129,3 +186,57 @@ Friend Module TestProgram
         Raise(tree, "OnMouseUp", click)
     End Sub
 End Module
+
+''' <summary>
+''' The web service stand-in on a free loopback port, serving a copy of the shipped registry.
+''' </summary>
+Friend Class CStandIn
+    Implements IDisposable
+
+    Public ReadOnly Registry As String = Path.Combine(Path.GetTempPath(), "ronin-tests-" & Guid.NewGuid().ToString("N") & ".edb")
+    Public ReadOnly Proxy As WebProxy
+    Private ReadOnly m_service As CWebService
+
+    Public Sub New()
+        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        Proxy = New WebProxy("127.0.0.1", CType(probe.LocalEndpoint, IPEndPoint).Port)
+        probe.Stop()
+
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ronin_en.edb"), Registry)
+        m_service = New CWebService(Proxy.Address.Port, Registry)
+        Dim server As New Thread(AddressOf m_service.Run)
+        server.IsBackground = True
+        server.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_service.Close()
+        File.Delete(Registry)
+    End Sub
+End Class
+
+''' <summary>
+''' The user's data out of the way while it lives: the favorites in a fresh folder (XDG_DATA_HOME
+''' under Mono), and the offline rulings put aside, so that there are none.
+''' </summary>
+Friend Class CUserData
+    Implements IDisposable
+
+    Private ReadOnly m_folder As String = Path.Combine(Path.GetTempPath(), "ronin-data-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly m_saved As String = Environment.GetEnvironmentVariable("XDG_DATA_HOME")
+    Private ReadOnly m_rulings As String = CDataFileManager.RulingsFileName
+
+    Public Sub New()
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", m_folder)
+        Directory.CreateDirectory(CDataFileManager.RulingsFolderName)
+        If File.Exists(m_rulings) Then File.Move(m_rulings, m_rulings & ".tests")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", m_saved)
+        If Directory.Exists(m_folder) Then Directory.Delete(m_folder, True)
+        File.Delete(m_rulings)
+        If File.Exists(m_rulings & ".tests") Then File.Move(m_rulings & ".tests", m_rulings)
+    End Sub
+End Class
