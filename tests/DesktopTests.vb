@@ -221,7 +221,8 @@ Public Class DesktopTests
                                 Dim output As Threading.Tasks.Task(Of String) = run.StandardOutput.ReadToEndAsync()
                                 Dim ended As Boolean = run.WaitForExit(30000)
                                 If Not ended Then run.Kill()
-                                Assert.True(ended AndAlso run.ExitCode = 0, [step] & ": " & output.Result)
+                                ' (the process's own exit code may tell of Mono's shutdown, not of the test)
+                                Assert.True(ended AndAlso output.Result.Contains("Total: 1, Errors: 0, Failed: 0"), [step] & ": " & output.Result)
                             End Using
                         Next
                     Finally
