@@ -90,7 +90,8 @@ Public Class DesktopTests
     <Fact>
     Public Sub Options_ManualProxy_IsSavedAndUsed()
         Dim boxes As New List(Of String)
-        Dim proxy As CProxyOptions = New COptions().Proxy
+        Dim putBack As Action = SavedOptions()
+        Dim proxy As CProxyOptions
         Using service As New CStandIn()
             Try
                 RunMain(True, Sub(form) Part(Of MenuItem)(form, "m_toolsOptions").PerformClick(),
@@ -104,7 +105,7 @@ Public Class DesktopTests
                                 Raise(box, "OnValidating", New CancelEventArgs())
                             Next
                             Part(Of Button)(dialog, "m_close").PerformClick()
-                        End Sub)
+                        End Sub, keep:=True)
                 proxy = New COptions().Proxy
                 Assert.Equal(CProxyOptions.ProxyMode.Manual, proxy.Mode)
                 Dim used As Net.WebProxy = CType(proxy.CreateWebProxy(), Net.WebProxy)
@@ -118,8 +119,7 @@ Public Class DesktopTests
                         End Sub)
                 Assert.Empty(boxes)
             Finally
-                proxy.Mode = CProxyOptions.ProxyMode.InternetExplorer
-                proxy.AuthenticationRequired = False
+                putBack()
             End Try
         End Using
     End Sub
@@ -182,33 +182,34 @@ Public Class DesktopTests
             Case "exit"
                 RunMain(True, Sub(form)
                                   Dim toggle As MenuItem = Part(Of MenuItem)(form, "m_toolsRestrictionList")
-                                  Dim left As Rectangle
+                                  Dim placed As Rectangle
                                   Part(Of TabControl)(form, "m_cardListTabs").SelectedIndex = 1
                                   Part(Of MenuItem)(form, "m_toolsFinder").PerformClick()
                                   Part(Of Control)(form, "m_hsplit").Left += 40
-                                  form.Location += New Size(60, 40)
+                                  form.Location = New Point(60, 40)
                                   toggle.PerformClick()
                                   resList(form).Location = New Point(20, 30)
                                   PumpUntil(Function() False, 2)
-                                  left = resList(form).Bounds
+                                  placed = resList(form).Bounds
                                   toggle.PerformClick()
                                   toggle.PerformClick()
-                                  PumpUntil(Function() resList(form).Bounds = left, 5)
-                                  Assert.Equal(left, resList(form).Bounds)
-                                  File.WriteAllLines(record, {form.Bounds.ToString(), left.ToString(), split(form).ToString()})
+                                  PumpUntil(Function() resList(form).Bounds = placed, 5)
+                                  Assert.Equal(placed, resList(form).Bounds)
+                                  File.WriteAllLines(record, {form.Bounds.ToString(), placed.ToString(), split(form).ToString()})
                                   Part(Of MenuItem)(form, "m_fileExit").PerformClick()
                               End Sub, keep:=True)
             Case "start"
-                Dim left As String() = File.ReadAllLines(record)
+                Dim recorded As String() = File.ReadAllLines(record)
                 RunMain(True, Sub(form)
-                                  PumpUntil(Function() form.Bounds.ToString() = left(0), 5)
-                                  Assert.Equal(left(0), form.Bounds.ToString())
-                                  Assert.Equal(left(1), resList(form).Bounds.ToString())
+                                  PumpUntil(Function() form.Bounds.ToString() = recorded(0), 5)
+                                  Assert.Equal(recorded(0), form.Bounds.ToString())
+                                  Assert.Equal(recorded(1), resList(form).Bounds.ToString())
                                   Assert.Equal(1, Part(Of TabControl)(form, "m_cardListTabs").SelectedIndex)
                                   Assert.True(Part(Of Form)(form, "m_cardFinder").Visible)
-                                  Assert.Equal(CSng(left(2)), split(form), 2)
+                                  Assert.Equal(CSng(recorded(2)), split(form), 2)
                               End Sub, layout:=Layout(New COptions()))
             Case Else
+                Dim putBack As Action = SavedOptions()
                 Using manager As Process = StartDesktop("openbox"), tray As Process = StartDesktop("trayer")
                     Try
                         For Each [step] As String In {"exit", "start"}
@@ -229,6 +230,7 @@ Public Class DesktopTests
                         tray.Kill()
                         manager.Kill()
                         File.Delete(record)
+                        putBack()
                     End Try
                 End Using
         End Select

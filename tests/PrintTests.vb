@@ -106,7 +106,6 @@ Public Class PrintTests
                                                  End Sub))
             Finally
                 Environment.SetEnvironmentVariable("http_proxy", Nothing)
-                CGlobals.Options.Print.OnlyWhenRulings = True
             End Try
         End Using
 
@@ -158,8 +157,7 @@ Public Class PrintTests
     ''' </summary>
     <Fact>
     Public Sub PageSetup_FromTheMenuAndThePrintDialog_IsKeptAndPrinted()
-        Dim before As CPrintOptions = New COptions().Print
-        Dim kept As CPrintOptions
+        Dim kept As CPrintOptions = Nothing
         Dim setups As Integer = 0, printing As Boolean
         Dim setup As PageSetupDialog = Nothing
         Dim page As String
@@ -168,14 +166,15 @@ Public Class PrintTests
                 Dim metric As Boolean = Part(Of Control)(setup, "groupbox_margin").Text.Contains("millimeters")
                 Part(Of TextBox)(setup, box).Text = If(metric, inches * 25.4, inches).ToString(Globalization.CultureInfo.CurrentCulture)
             End Sub
-        Try
-            page = Printed(1, Sub() RunMain(True, Sub(form)
+        page = Printed(1, Sub() RunMain(True, Sub(form)
                                                       Dim tree As TreeView = Part(Of TreeView)(Part(Of CCardSetTreeView)(form, "m_setTreeView"), "m_treeView")
                                                       setup = Part(Of PageSetupDialog)(form, "m_pageSetup")
                                                       Part(Of MenuItem)(form, "m_filePageSetup").PerformClick()
                                                       Part(Of TabControl)(form, "m_cardListTabs").SelectedIndex = 1
                                                       ClickNode(tree, tree.Nodes(0))
                                                       Part(Of MenuItem)(form, "m_filePrint").PerformClick()
+                                                      ' as the next start reads them
+                                                      kept = New COptions().Print
                                                   End Sub,
                                             Sub(dialog)
                                                 If dialog.Text = "Page Setup" Then
@@ -195,12 +194,6 @@ Public Class PrintTests
                                                     Part(Of Button)(dialog, "m_ok").PerformClick()
                                                 End If
                                             End Sub), "-bbox")(0)
-            kept = New COptions().Print
-        Finally
-            CGlobals.Options.Print.PageSettings.Landscape = before.PageSettings.Landscape
-            CGlobals.Options.Print.PageSettings.Margins = before.PageSettings.Margins
-            CGlobals.Options.Print.Save()
-        End Try
 
         Assert.Equal(2, setups)
         Assert.True(kept.PageSettings.Landscape)

@@ -19,9 +19,8 @@ Friend Module TestProgram
     ''' <summary>
     ''' Runs CMain.Main (offline or online) and, once the main window shows, the job on its
     ''' thread; then closes it. Any other window shown meanwhile (a message box) goes to onOther.
-    ''' The user's settings that the jobs change are put back. layout, as Layout gives it, is the
-    ''' window layout the run starts with (else the first tab, no tool windows). With keep, what the
-    ''' run saved stays.
+    ''' The user's options that the run changes are put back, unless keep. layout, as Layout gives
+    ''' it, is the window layout the run starts with (else the first tab, no tool windows).
     ''' </summary>
     Sub RunMain(ByVal offline As Boolean, ByVal job As Action(Of CMainForm), Optional ByVal onOther As Action(Of Form) = Nothing, Optional ByVal layout As Object() = Nothing, Optional ByVal keep As Boolean = False)
         Dim failure As Exception = Nothing, started As Boolean
@@ -43,16 +42,13 @@ Friend Module TestProgram
                 Next
             End Sub
         Dim options As New COptions()
-        Dim saved As Object() = TestProgram.Layout(options)
-        Dim restore As Action(Of COptions, Object()) = _
-            Sub(o, v)
-                o.Startup.OfflineMode = CBool(v(0)) : o.Window.ActiveTabPage = CInt(v(1)) : o.Window.SplitPercent = CSng(v(2))
-                o.Window.ShowCardFinder = CBool(v(3)) : o.Window.ShowRestrictionList = CBool(v(4))
-                o.CardFinder.AlwaysOnTop = CBool(v(5)) : o.CardFinder.SynchronizeView = CBool(v(6))
-            End Sub
+        Dim putBack As Action = SavedOptions()
+        Dim start As Object() = If(layout, New Object() {offline, 0, options.Window.SplitPercent, False, False, False, True})
         Dim main As New Thread(Sub() CMain.Main(New String() {}))
 
-        restore(options, If(layout, New Object() {offline, 0, saved(2), False, False, False, True}))
+        options.Startup.OfflineMode = CBool(start(0)) : options.Window.ActiveTabPage = CInt(start(1)) : options.Window.SplitPercent = CSng(start(2))
+        options.Window.ShowCardFinder = CBool(start(3)) : options.Window.ShowRestrictionList = CBool(start(4))
+        options.CardFinder.AlwaysOnTop = CBool(start(5)) : options.CardFinder.SynchronizeView = CBool(start(6))
         ' Each run has its own UI thread; a synchronization context left by an earlier run would
         ' take the completions of this run's downloads.
         WindowsFormsSynchronizationContext.AutoInstall = False
@@ -61,13 +57,27 @@ Friend Module TestProgram
         main.Start()
         Dim ended As Boolean = main.Join(90000)
         RemoveHandler Application.Idle, onIdle
-        If Not keep Then restore(New COptions(), saved)
+        If Not keep Then putBack()
         Assert.True(ended, "the main window did not open and close")
         If failure IsNot Nothing Then ExceptionDispatchInfo.Capture(failure).Throw()
     End Sub
 
     ''' <summary>
-    ''' The saved settings that RunMain puts back.
+    ''' The program's options as they stand; the action returned puts them back.
+    ''' </summary>
+    Function SavedOptions() As Action
+        Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Brinonex Group\RONIN")
+        Dim names As String() = key.GetValueNames()
+        Dim values As Object() = names.Select(Function(n) key.GetValue(n)).ToArray()
+        Return Sub()
+                   For i As Integer = 0 To names.Length - 1
+                       key.SetValue(names(i), values(i))
+                   Next
+               End Sub
+    End Function
+
+    ''' <summary>
+    ''' The window layout, as RunMain's layout takes it.
     ''' </summary>
     Function Layout(ByVal options As COptions) As Object()
         Return New Object() {options.Startup.OfflineMode, options.Window.ActiveTabPage, options.Window.SplitPercent, options.Window.ShowCardFinder,
