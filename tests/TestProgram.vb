@@ -63,13 +63,17 @@ Friend Module TestProgram
     End Sub
 
     ''' <summary>
-    ''' The program's options as they stand; the action returned puts them back.
+    ''' The program's options as they stand; the action returned puts them back and removes those
+    ''' set since.
     ''' </summary>
     Function SavedOptions() As Action
         Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Brinonex Group\RONIN")
         Dim names As String() = key.GetValueNames()
         Dim values As Object() = names.Select(Function(n) key.GetValue(n)).ToArray()
         Return Sub()
+                   For Each added As String In key.GetValueNames().Except(names)
+                       key.DeleteValue(added)
+                   Next
                    For i As Integer = 0 To names.Length - 1
                        key.SetValue(names(i), values(i))
                    Next
