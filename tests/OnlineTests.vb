@@ -76,9 +76,9 @@ Public Class OnlineTests
     End Sub
 
     ''' <summary>
-    ''' A card chosen in the Cards list shows its stats, text and the rulings the service answers,
-    ''' and its context menu copies them; with the service gone the download fails, and the status
-    ''' bar's error, double-clicked, tells why.
+    ''' A card chosen in the Cards list, the first after the start, shows its stats, text and the
+    ''' rulings the service answers, set on the UI thread, and its context menu copies them; with
+    ''' the service gone the download fails, and the status bar's error, double-clicked, tells why.
     ''' </summary>
     <Fact>
     Public Sub CardWorkspace_ShowsTheServicesRulings_CopiesThem_AndTellsAFailedDownload()
@@ -93,6 +93,8 @@ Public Class OnlineTests
                                    Part(Of MenuItem)(workspace, item).PerformClick()
                                    Return Clipboard.GetText().Replace(vbCr, "")
                                End Function
+                           Dim ui As Threading.Thread = Threading.Thread.CurrentThread, offThread As Boolean
+                           AddHandler rulings.TextChanged, Sub() offThread = offThread OrElse Threading.Thread.CurrentThread IsNot ui
                            Dim data As String = "Ashen Lantern Keeper" & vbLf & "Effect Monster (Spellcaster / FIRE / 4 Stars / ATK 1500 / DEF 1000)" & vbLf & vbLf &
                                                 "Once per turn: draw 1 card, then discard 1 card." & vbLf
                            Dim served As String = bullet & " If you have no card in your hand after drawing, you still discard the drawn card." & vbLf & vbLf &
@@ -101,6 +103,7 @@ Public Class OnlineTests
                            Enter(writeIn, "Ashen Lantern Keeper")
                            PumpUntil(Function() rulings.Text <> "Downloading...", 30)
                            Assert.Equal(served, rulings.Text.Replace(vbCr, ""))
+                           Assert.False(offThread, "the first card's rulings reached the workspace off the UI thread")
                            Assert.Equal(data, copied("m_copyData"))
                            Assert.Equal(served, copied("m_copyRulings"))
                            Assert.Equal(data & vbLf & served, copied("m_copyAll"))

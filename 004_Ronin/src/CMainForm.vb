@@ -85,8 +85,10 @@ Public Class CMainForm
 
         Else
 
-            Me.m_cardWorkspace.SelectCard(cardid)
+            ' The workspace is put on the form first: its handle then exists, so the rulings request
+            ' that SelectCard starts has its reply handled on this thread.
             Me.SwitchWorkspacePanels(Me.m_cardWorkspace)
+            Me.m_cardWorkspace.SelectCard(cardid)
 
         End If
 
