@@ -152,6 +152,7 @@ Public Class CWebService
                 Next
 
             Case "GetLatestDatabaseVersion"
+                If IsNothing(Argument([call], "roninVersion")) Then Throw New NotSupportedException("Missing argument 'roninVersion'")
                 ' this call alone is mapped without a namespace
                 w.WriteStartElement("GetLatestDatabaseVersionResponse")
                 w.WriteStartElement("return")

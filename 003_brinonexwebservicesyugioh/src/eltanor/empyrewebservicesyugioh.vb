@@ -113,7 +113,7 @@ Namespace eltanor
         '''<remarks/>
         <System.Web.Services.Protocols.SoapRpcMethodAttribute("http://www.eltanor.example/webservices/brinonex.webservices.yugioh.php/GetLatestDatabaseVer" & _
                 "sion", RequestNamespace:="", ResponseNamespace:="")> _
-        Public Function GetLatestDatabaseVersion(<System.Xml.Serialization.SoapElementAttribute("roninVersion ")> ByVal roninVersion As String) As <System.Xml.Serialization.SoapElementAttribute("return")> RoninDB
+        Public Function GetLatestDatabaseVersion(<System.Xml.Serialization.SoapElementAttribute("roninVersion")> ByVal roninVersion As String) As <System.Xml.Serialization.SoapElementAttribute("return")> RoninDB
             ' Unlike the other operations, this one is mapped with empty request and response
             ' namespaces.
             Dim results() As Object = Me.Invoke("GetLatestDatabaseVersion", New Object() {roninVersion})
