@@ -40,6 +40,28 @@ Public Class DatabaseTests
         Assert.Equal(New String() {"card 15 print 16", "print", "views"}, raised.ToArray())
     End Sub
 
+    ''' <summary>
+    ''' A view finds the rows it lists; a set filter that leaves select-all through Add or Remove
+    ''' narrows the views as any filter change does.
+    ''' </summary>
+    <Fact>
+    Public Sub Views_FindTheirRows_AndASetFilterLeavingSelectAll_Narrows()
+        Dim views As CDatabaseApplicationViews = m_db.ApplicationViews
+        Dim sets As CSeriesCodeFilters = m_db.Filters.SeriesCodes
+        Dim row As Object = views.Card(3)
+        Assert.True(views.Card.Contains(row))
+        Assert.Equal(3, views.Card.IndexOf(row))
+
+        sets.SetRange(New String() {"EMB"})
+        sets.SelectAll()
+        sets.Add("EMB")
+        Assert.Equal(7, views.Print.Count)
+        sets.SelectAll()
+        Assert.Equal(22, views.Print.Count)
+        sets.Remove("TDR")
+        Assert.Equal(7, views.Print.Count)
+    End Sub
+
     <Fact>
     Public Sub AnUnknownCard_HasNoIdAndNoDisplayInfo()
         Assert.Equal(Guid.Empty, m_db.LookupCardID("No Such Card"))

@@ -118,7 +118,7 @@ Public MustInherit Class CDataRowView
 
 	Public Overridable ReadOnly Property IsSynchronized() As Boolean Implements ICollection.IsSynchronized
 		Get
-			Return True
+			Return False
 		End Get
 	End Property 'CDataRowView.IsSynchronized
 
@@ -141,12 +141,12 @@ Public MustInherit Class CDataRowView
 	End Sub 'CDataRowView.Clear
 
 	Public Overridable Function Contains(ByVal value As Object) As Boolean Implements IList.Contains
-		If TypeOf value Is System.Data.DataRow Then Return False
+		If Not TypeOf value Is System.Data.DataRow Then Return False
 		Return m_rows.Contains(value)
 	End Function 'CDataRowView.Contains
 
 	Public Overridable Function IndexOf(ByVal value As Object) As Integer Implements IList.IndexOf
-		If TypeOf value Is System.Data.DataRow Then Return -1
+		If Not TypeOf value Is System.Data.DataRow Then Return -1
 		Return m_rows.IndexOf(value)
 	End Function 'CDataRowView.IndexOf
 

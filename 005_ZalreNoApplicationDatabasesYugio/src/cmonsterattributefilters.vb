@@ -74,14 +74,15 @@ Public Class CMonsterAttributeFilters
         '' Convert the value to lower case
         If Not Me.m_convUpper Then
             ' Folding happens before the duplicate check, so "Light" and "LIGHT" are one
-            ' value. If the value is already held, select-all is still switched off but no
-            ' event is raised.
+            ' value. If the value is already held, select-all is still switched off, and the
+            ' event is raised only if it was on.
             value = value.ToLower()
         Else
             value = value.ToUpper()
         End If
 
         '' Make sure the user is seeing only what they've selected
+        Dim wasAll As Boolean = Me.m_selectAll
         Me.m_selectAll = False
 
         '' First, make sure that the value isn't already in the collection
@@ -91,6 +92,9 @@ Public Class CMonsterAttributeFilters
             Dim i As Integer = Me.m_col.Add(value)
 
             '' Notify anyone who cares that a change has been made
+            Me.RaiseFilterChangedEvent()
+        ElseIf wasAll Then
+            '' Leaving select-all is a change too
             Me.RaiseFilterChangedEvent()
         End If
     End Sub
@@ -181,19 +185,24 @@ Public Class CMonsterAttributeFilters
     Public Sub Remove(ByVal value As String)
         '' Convert the value to lower case
         If Not Me.m_convUpper Then
-            ' Even a value that is not held switches off select-all, and no event is raised in
-            ' that case.
+            ' Even a value that is not held switches off select-all; the event is then raised
+            ' only if it was on.
             value = value.ToLower()
         Else
             value = value.ToUpper()
         End If
 
         '' Make sure the user is seeing only what they've selected
+        Dim wasAll As Boolean = Me.m_selectAll
         Me.m_selectAll = False
 
         '' Make sure that this value is actually in the collection
         '' if it isn't we don't bother going any further.
-        If Not Me.m_col.Contains(value) Then Exit Sub
+        If Not Me.m_col.Contains(value) Then
+            '' Leaving select-all is a change too
+            If wasAll Then Me.RaiseFilterChangedEvent()
+            Exit Sub
+        End If
 
         '' Change has occured, so remove the item
         Me.m_col.Remove(value)

@@ -75,6 +75,7 @@ Public Class CSeriesCodeFilters
         End If
 
         '' Make sure the user is seeing only what they've selected
+        Dim wasAll As Boolean = Me.m_selectAll
         Me.m_selectAll = False
 
         '' First, make sure that the value isn't already in the collection
@@ -84,6 +85,9 @@ Public Class CSeriesCodeFilters
             Dim i As Integer = Me.m_col.Add(value)
 
             '' Notify anyone who cares that a change has been made
+            Me.RaiseFilterChangedEvent()
+        ElseIf wasAll Then
+            '' Leaving select-all is a change too
             Me.RaiseFilterChangedEvent()
         End If
     End Sub
@@ -173,11 +177,16 @@ Public Class CSeriesCodeFilters
         End If
 
         '' Make sure the user is seeing only what they've selected
+        Dim wasAll As Boolean = Me.m_selectAll
         Me.m_selectAll = False
 
         '' Make sure that this value is actually in the collection
         '' if it isn't we don't bother going any further.
-        If Not Me.m_col.Contains(value) Then Exit Sub
+        If Not Me.m_col.Contains(value) Then
+            '' Leaving select-all is a change too
+            If wasAll Then Me.RaiseFilterChangedEvent()
+            Exit Sub
+        End If
 
         '' Change has occured, so remove the item
         Me.m_col.Remove(value)
