@@ -26,7 +26,12 @@ Public Class CRulingsFile
           Dim db As New eDBConnection(strConnect)
 
           db.Open()
-          InitializeDataFile(db)
+          Try
+              InitializeDataFile(db)
+          Catch
+              db.Close()
+              Throw
+          End Try
           Return New CRulings(db)
       End Function
 
@@ -92,9 +97,9 @@ Public Class CRulingsFile
           Catch ex As Exception
               tx.Rollback()
               Throw ex
+          Finally
+              cmd.Dispose()
           End Try
-
-          cmd.Dispose()
       End Sub
 
 #End Region
