@@ -28,6 +28,19 @@ Public Class DataFileTests
     End Sub
 
     <Fact>
+    Public Sub FavoritesFile_AFolderRemovedUnderAnotherCase_IsGoneFromTheFile()
+        Dim file As String = Path.Combine(m_dir, "favorites.ydf")
+        Dim favs As CFavorites = CFavoritesFile.Open(file, True)
+        favs.Add("Decks")
+        favs.Remove("decks")
+        favs.Dispose()
+
+        favs = CFavoritesFile.Open(file)
+        Assert.False(favs.Contains("Decks"))
+        favs.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub Rulings_StoredReadBackAndCleared()
         Dim file As String = Path.Combine(m_dir, "rulings.dat")
         Dim card As Guid = Guid.NewGuid()

@@ -523,7 +523,8 @@ Public Class CFavorites : Implements IDisposable, IEnumerable
         Dim cmd As New eDBCommand(sql, m_conn)
         Dim pName As New eDBParameter("@NAME", DbType.String)
         Dim wasDefault As Boolean = False
-        pName.Value = name
+        ' The stored name: the search above ignores case, the DELETE does not.
+        pName.Value = CType(m_folders(index), CFavoritesFolder).Name
         cmd.Parameters.Add(pName)
 
         ' The folders_after_delete trigger deletes this folder's card rows.
