@@ -439,7 +439,9 @@ namespace ZalreNo.Application.Controls
 				int iCheckBoxWidth;
 				// The title width is the measured text plus room for the check glyph: 18 pixels on
 				// the Win9x path, 13 otherwise.
-				SizeF m_pValueSize = this.CreateGraphics().MeasureString(value, this.Font);
+				SizeF m_pValueSize;
+				using (Graphics pGraphics = this.CreateGraphics())
+					m_pValueSize = pGraphics.MeasureString(value, this.Font);
 				iCheckBoxWidth=(int)m_pValueSize.Width;
 				m_pCheckBox.Text=value;
 				if (s_bWin9X!=0)
@@ -685,7 +687,7 @@ namespace ZalreNo.Application.Controls
 			set {m_enabled=value;}
 		}
 
-		private bool m_enabled;
+		private bool m_enabled = true;
 	}
 
 	public class NiceSplitter : Splitter
@@ -762,12 +764,13 @@ namespace ZalreNo.Application.Controls
 		{
 			if (pArgs.KeyCode == Keys.Return)
 			{
-				// Enter runs the Validating handlers directly; the base OnKeyUp is never called
-				// here, so KeyUp handlers never see any key.
+				// Enter runs the Validating handlers directly; the base OnKeyUp is not called
+				// for it, so KeyUp handlers see every key but Enter.
 				OnValidating(new CancelEventArgs());
 				pArgs.Handled = true;
 				return;
 			}
+			base.OnKeyUp(pArgs);
 		}
 	}
 

@@ -208,7 +208,8 @@ namespace ZalreNo.Application.Controls
 					Graphics pGraphics = Graphics.FromImage( pBuffer );
 					
                     //  Render the background image to a buffer
-                    pGraphics.FillRectangle( new SolidBrush( this.BackColor ), ClientRectangle );
+                    using (SolidBrush pBrush = new SolidBrush( this.BackColor ))
+                        pGraphics.FillRectangle( pBrush, ClientRectangle );
 					pGraphics.DrawImage( m_pBackground, ClientRectangle );
 					pGraphics.Dispose();
 
@@ -270,8 +271,10 @@ namespace ZalreNo.Application.Controls
 			    // The label's location and size give where the text goes, so the label must sit at
 			    // the same offset in the background image.
 			    RectangleF pBounds = new RectangleF( new PointF( m_pStatusLabel.Location.X, m_pStatusLabel.Location.Y ), new SizeF( m_pStatusLabel.Size ) );
-                pGraphics.DrawString(m_pStatusMessage, m_pStatusLabel.Font, new SolidBrush(m_pStatusLabel.ForeColor), pBounds, pFormat);
+                using (SolidBrush pBrush = new SolidBrush(m_pStatusLabel.ForeColor))
+                    pGraphics.DrawString(m_pStatusMessage, m_pStatusLabel.Font, pBrush, pBounds, pFormat);
                 pGraphics.Dispose();
+                pFormat.Dispose();
             }
 
 			return pLayeredImage;

@@ -169,6 +169,7 @@ namespace ZalreNo.Application.Controls
                 m_highlight = false;
                 Refresh();
             }
+            base.OnMouseLeave(pArgs);
         }
 
         protected override void OnMouseMove(MouseEventArgs pArgs)
@@ -182,6 +183,7 @@ namespace ZalreNo.Application.Controls
                 m_highlight = highlight;
                 Refresh();
             }
+            base.OnMouseMove(pArgs);
         }
 
 
@@ -195,6 +197,7 @@ namespace ZalreNo.Application.Controls
                 else
                     Collapse();
             }
+            base.OnMouseUp(pArgs);
         }
 
         protected override void OnPaint(PaintEventArgs pPaintArgs)
@@ -378,7 +381,8 @@ namespace ZalreNo.Application.Controls
             // The text starts 8 pixels in and stops 23 pixels from the right, leaving room for the
             // button, and is centred in the height minus two.
             bounds = new RectangleF( (float)8, (((float)(Height-2) - (float)bold.Height) * 0.5f), (float)(Width - 31), (float)bold.Height);
-            pPaintArgs.Graphics.DrawString(Text, bold, new SolidBrush(ForeColor), bounds, StringFormat.GenericTypographic);
+            using (SolidBrush brush = new SolidBrush(ForeColor))
+                pPaintArgs.Graphics.DrawString(Text, bold, brush, bounds, StringFormat.GenericTypographic);
             
             bold.Dispose();
 
