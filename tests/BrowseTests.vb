@@ -137,6 +137,19 @@ Public Class BrowseTests
                         Assert.Equal(" 21 cards", status.Text)
                     Next
                     Assert.Equal(8, setCards.Items.Cast(Of ListViewItemEx)().Count(Function(i) i.Enabled))
+
+                    ' Bound again, a check reaches its filter once.
+                    adv.Unbind()
+                    adv.Bind(db)
+                    Dim changes As Integer = 0
+                    AddHandler db.Filters.MonsterCards.Types.FilterChanged, Sub() changes += 1
+                    AddHandler db.Filters.MonsterCards.Attributes.FilterChanged, Sub() changes += 1
+                    For Each family As String In {"m_types", "m_attributes"}
+                        With Part(Of ListView)(Part(Of Control)(monsters, family), "m_listView").Items(0)
+                            .Checked = Not .Checked
+                        End With
+                    Next
+                    Assert.Equal(2, changes)
                 End Sub)
     End Sub
 
@@ -166,6 +179,16 @@ Public Class BrowseTests
                         Part(Of TreeView)(finder, "m_treeView").Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text & " " & n.Nodes(0).Text))
                     Enter(Part(Of TextBox)(finder, "m_writeIn"), "Copperwing Drake")
                     Assert.Equal("Copperwing Drake: Ember Vault EMB-001 [Common], Tidereach Chronicles TDR-001 [Common]", found())
+
+                    ' A card with no prints shows none, not the last card's.
+                    Dim cards As DataTable = Part(Of CDatabase)(form, "m_dbs").Tables.Card
+                    Dim unprinted As DataRow = cards.NewRow()
+                    unprinted.ItemArray = cards.Rows(0).ItemArray
+                    unprinted("cardid") = Guid.NewGuid()
+                    unprinted("name") = "Unprinted Card"
+                    cards.Rows.Add(unprinted)
+                    finder.Synchronize(CType(unprinted("cardid"), Guid))
+                    Assert.Equal("Unprinted Card: ", found())
 
                     ' Sync follows the card selected in the main window, until it is turned off.
                     Dim writeIn As TextBox = Part(Of TextBox)(Part(Of CCardListView)(form, "m_cardListView"), "m_writeIn")

@@ -80,7 +80,7 @@ Public Class DesktopTests
 
         Assert.StartsWith("RONIN Version: " & m_version, report)
         Assert.Contains("Message: [The Card Registry data file is missing]", report)
-        Assert.Equal(New String() {"mailto:errors@support.example?subject=RONIN%20Application%20Error%20Report&body=" & HttpUtility.UrlEncode(report)}, Launched(1))
+        Assert.Equal(New String() {"mailto:errors@support.example?subject=RONIN%20Application%20Error%20Report&body=" & Uri.EscapeDataString(report)}, Launched(1))
     End Sub
 
     ''' <summary>

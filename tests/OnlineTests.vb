@@ -116,6 +116,14 @@ Public Class OnlineTests
                            PumpUntil(Function() rulings.Text <> "Downloading...", 60)
                            Assert.Equal("Error(s) occurred during download.", rulings.Text)
                            Raise(Part(Of StatusBar)(form, "m_statusBar"), "OnDoubleClick", EventArgs.Empty)
+
+                           ' Downloads ended and begun in quick succession each stop their progress.
+                           Dim status As CRoninStatusBar = Part(Of CRoninStatusBar)(form, "m_statusBar")
+                           Dim bar As Control = Part(Of Control)(status, "m_progressBar")
+                           status.BeginNetworkOperation() : status.EndNetworkOperation()
+                           status.BeginNetworkOperation() : status.EndNetworkOperation()
+                           PumpUntil(Function() False, 2)
+                           Assert.False(bar.Visible, "the progress bar stayed after its downloads ended")
                        End Sub, Answer(boxes))
 
         Assert.Equal("Network Error: [System.Web.Services]" & vbCrLf & vbCrLf & "Error: ConnectFailure (Connection refused)", Assert.Single(boxes))
@@ -180,18 +188,28 @@ Public Class OnlineTests
     End Sub
 
     ''' <summary>
-    ''' With the service out of reach, start-up tells of the network problem and runs offline.
+    ''' With the service out of reach, start-up tells of the network problem, at the ping or (the
+    ''' ping turned off) at the update check, and runs offline.
     ''' </summary>
-    <Fact>
-    Public Sub StartUp_ServiceOutOfReach_TellsTheNetworkProblem_AndRunsOffline()
+    <Theory>
+    <InlineData(True, "RONIN: Network problems are preventing RONIN from communicating over the Internet.")>
+    <InlineData(False, "RONIN: The check for updates could not reach the RONIN web service.")>
+    Public Sub StartUp_ServiceOutOfReach_TellsTheNetworkProblem_AndRunsOffline(ByVal ping As Boolean, ByVal told As String)
         Dim boxes As New List(Of String)
+        Dim putBack As Action = SavedOptions()
+        Dim options As New COptions()
         m_service.Dispose()
 
-        RunMain(False, Sub(form)
-                           Assert.True(CGlobals.Options.Startup.OfflineMode)
-                           Assert.True(Part(Of Control)(form, "m_offlineModeFlag").Visible)
-                       End Sub, Answer(boxes))
+        options.Startup.Ping = ping
+        Try
+            RunMain(False, Sub(form)
+                               Assert.True(CGlobals.Options.Startup.OfflineMode)
+                               Assert.True(Part(Of Control)(form, "m_offlineModeFlag").Visible)
+                           End Sub, Answer(boxes))
+        Finally
+            putBack()
+        End Try
 
-        Assert.StartsWith("RONIN: Network problems are preventing RONIN from communicating over the Internet.", Assert.Single(boxes))
+        Assert.StartsWith(told, Assert.Single(boxes))
     End Sub
 End Class

@@ -26,24 +26,50 @@ Public Class PrintTests
         Return CType(m_db.Tables.Series.Select("code = '" & code & "'")(0)("seriesid"), Guid)
     End Function
 
+    ''' <summary>
+    ''' A document printed again (a preview, then the printer) lays out the same pages.
+    ''' </summary>
     <Fact>
     Public Sub ChecklistAndSpoiler_ListTheSetsPrintsInNumberOrder_OverPages()
         Dim checklist As New CChecklistPrintItems(SeriesId("EMB"), m_db)
         Dim spoiler As New CSpoilerPrintItems(SeriesId("EMB"), m_db)
+        Dim checklistDoc As New CChecklistPrintDocument(checklist)
+        Dim spoilerDoc As New CSpoilerPrintDocument(spoiler)
 
         Assert.Equal(Enumerable.Range(1, 7).Select(Function(i) "EMB-00" & i), checklist.Items.Cast(Of CChecklistPrintItem)().Select(Function(i) i.Number))
         Assert.Equal(1, Pages(New CChecklistPrintDocument(checklist), New Margins(100, 100, 100, 100)))
-        Assert.Equal(2, Pages(New CChecklistPrintDocument(checklist), New Margins(100, 100, 100, 880)))
+        Assert.Equal(2, Pages(checklistDoc, New Margins(100, 100, 100, 880)))
+        Assert.Equal(2, Pages(checklistDoc, New Margins(100, 100, 100, 880)))
         Assert.Equal(1, Pages(New CSpoilerPrintDocument(spoiler), New Margins(100, 100, 100, 100)))
-        Assert.Equal(3, Pages(New CSpoilerPrintDocument(spoiler), New Margins(100, 100, 100, 700)))
+        Assert.Equal(3, Pages(spoilerDoc, New Margins(100, 100, 100, 700)))
+        Assert.Equal(3, Pages(spoilerDoc, New Margins(100, 100, 100, 700)))
+
+        ' A card taller than a page is drawn, cut, on a page of its own, and the document ends.
+        Dim tall As Task(Of Integer) = Task.Run(Function() Pages(New CSpoilerPrintDocument(spoiler), New Margins(100, 100, 100, 950)))
+        Assert.True(tall.Wait(10000), "a card taller than the page was pushed on to page after page")
+        Assert.Equal(8, tall.Result)
     End Sub
 
+    ''' <summary>
+    ''' The restriction list goes on over pages and prints again the same; a card's name is drawn as
+    ''' wide as it was measured.
+    ''' </summary>
     <Fact>
     Public Sub RestrictionList_GoesOnOverPages()
         Dim list As Guid = CType(m_db.Tables.RestrictionList.Select("format = 'Open'", "effective")(0)("reslistid"), Guid)
+        Dim doc As New CResListPrintDocument(New CResListPrintItems(list, m_db))
 
         Assert.Equal(1, Pages(New CResListPrintDocument(New CResListPrintItems(list, m_db)), New Margins(100, 100, 100, 100)))
-        Assert.Equal(2, Pages(New CResListPrintDocument(New CResListPrintItems(list, m_db)), New Margins(100, 100, 100, 880)))
+        Assert.Equal(2, Pages(doc, New Margins(100, 100, 100, 880)))
+        Assert.Equal(2, Pages(doc, New Margins(100, 100, 100, 880)))
+
+        Using page As New Bitmap(850, 1100), g As Graphics = Graphics.FromImage(page), font As New Font(CGlobals.PrintFont.FontFamily, 10)
+            Dim width As Integer = CInt(g.MeasureString("Stormcrown Hydra", font).Width) + 10
+            Dim args As New PrintPageEventArgs(g, New Rectangle(100, 100, width, 900), New Rectangle(0, 0, 850, 1100), New PageSettings())
+            Dim section As New CResListDocumentCardSection("Stormcrown Hydra")
+            Assert.Equal(section.CalculateHeight(args), section.Render(args, 100))
+            section.Dispose()
+        End Using
     End Sub
 
     ''' <summary>
@@ -207,15 +233,28 @@ Public Class PrintTests
     End Sub
 
     ''' <summary>
-    ''' The restriction list's Print button prints the list shown, each level with its cards.
+    ''' The restriction list's Print button prints the list shown, each level with its cards, the
+    ''' page count shown from the UI thread; unbound, the list has nothing to print.
     ''' </summary>
     <Fact>
     Public Sub RestrictionList_Print_PrintsTheListShown()
+        Dim watched, offThread As Boolean
         Dim page As String = Printed(1, Sub() RunMain(True, Sub(form)
                                                                 Part(Of MenuItem)(form, "m_toolsRestrictionList").PerformClick()
-                                                                Part(Of Button)(Part(Of CRestrictionList)(form, "m_resList"), "m_print").PerformClick()
-                                                            End Sub))(0)
+                                                                Dim resList As CRestrictionList = Part(Of CRestrictionList)(form, "m_resList")
+                                                                Part(Of Button)(resList, "m_print").PerformClick()
+                                                                resList.Unbind()
+                                                                Part(Of Button)(resList, "m_print").PerformClick()
+                                                            End Sub,
+                                                      Sub(dialog)
+                                                          If TypeOf dialog Is CPrintController AndAlso Not watched Then
+                                                              watched = True
+                                                              Dim number As Control = Part(Of Control)(dialog, "m_pageNumber")
+                                                              AddHandler number.TextChanged, Sub() offThread = offThread OrElse number.InvokeRequired
+                                                          End If
+                                                      End Sub))(0)
 
+        Assert.True(watched AndAlso Not offThread, "the page count was shown from the print thread")
         Assert.StartsWith("Open Format Restriction List" & vbLf, page)
         Assert.Contains("Forbidden Cards" & vbLf & "    Stormcrown Hydra" & vbLf & vbLf & "Limited Cards" & vbLf & "    Obsidian Reaper" & vbLf & vbLf &
                         "Semi-Limited Cards" & vbLf & "    Hidden Snare" & vbLf & "    Quiet Harvest" & vbLf, page)

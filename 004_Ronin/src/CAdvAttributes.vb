@@ -55,6 +55,7 @@ Public Class CAdvAttributes
 
     'Will 'disconnect' from the datasource
     Public Sub Unbind() Implements IDataBound.Unbind
+        RemoveHandler m_listView.ItemCheck, AddressOf OnItemCheck
         m_bound = False
         m_listView.Items.Clear()
         m_dvMonsterCard = Nothing

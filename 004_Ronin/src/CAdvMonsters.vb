@@ -386,6 +386,8 @@ Public Class CAdvMonsters
         ' Requires m_dbs to be set. Each assignment can raise CheckedChanged, which must not be
         ' handled yet, or the values would be written straight back.
         m_groupBox.Checked = m_dbs.Filters.Cards.Monsters
+        ' The handler that shows or hides the context menu is not attached yet.
+        Me.ContextMenu = If(m_groupBox.Checked, m_contextMenu, Nothing)
         m_normal.Checked = m_dbs.Filters.MonsterCards.CardTypes.Normal
         m_fusion.Checked = m_dbs.Filters.MonsterCards.CardTypes.Fusion
         m_ritual.Checked = m_dbs.Filters.MonsterCards.CardTypes.Ritual

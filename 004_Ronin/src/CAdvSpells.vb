@@ -139,6 +139,8 @@ Partial Public Class CAdvSpells
     Private Sub MatchDatabaseState()
         ' Make sure we're in the same state as the database.
         m_groupBox.Checked = m_dbs.Filters.Cards.Spells
+        ' The handler that shows or hides the context menu is not attached yet.
+        Me.ContextMenu = If(m_groupBox.Checked, m_contextMenu, Nothing)
         m_normal.Checked = m_dbs.Filters.SpellCards.Types.Normal
         m_continuous.Checked = m_dbs.Filters.SpellCards.Types.Continuous
         m_equip.Checked = m_dbs.Filters.SpellCards.Types.Equipment

@@ -181,6 +181,8 @@ Public Class CAdvTraps
     Private Sub MatchDatabaseState()
 
         m_groupBox.Checked = m_dbs.Filters.Cards.Traps
+        ' The handler that shows or hides the context menu is not attached yet.
+        Me.ContextMenu = If(m_groupBox.Checked, m_contextMenu, Nothing)
         m_normal.Checked = m_dbs.Filters.TrapCards.Types.Normal
         m_continuous.Checked = m_dbs.Filters.TrapCards.Types.Continuous
         m_counter.Checked = m_dbs.Filters.TrapCards.Types.Counter

@@ -58,6 +58,7 @@ Public Class CAdvTypes
    End Property
 
    Public Sub Unbind() Implements IDataBound.Unbind
+      RemoveHandler m_listView.ItemCheck, AddressOf OnItemCheck
       m_bound = False
       m_listView.Items.Clear()
       m_dvMonsterCard = Nothing

@@ -250,6 +250,8 @@ Public Class CCardFinder
 		' Show stuff
 		If printRows.Length > 0 Then
 			RefreshListView(printRows)
+		Else
+			m_treeView.Nodes.Clear()
 		End If
 		m_name.Text = CStr(cardRow(m_dcName))
 		m_writeIn.Text = m_name.Text

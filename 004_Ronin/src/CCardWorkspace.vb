@@ -409,11 +409,15 @@ Public Class CCardWorkspace
 
     Catch ex                As Exception
       ' The service must return a String array; anything else reports RULINGS_BADDATA through
-      ' OperationError.
-      m_rulings.Text        = RULINGS_ERROR
+      ' OperationError, with the error text shown only for the current card.
+      If name.CompareTo(m_cardName) = 0 Then
+        m_rulings.Text      = RULINGS_ERROR
+      End If
 
       ' raise errors
       RaiseEvent  OperationError(New Exception(RULINGS_BADDATA, ex))
+      RaiseEvent  EndOperation()
+      Return
 
     End Try
 

@@ -134,6 +134,7 @@ Implements IDisposable
         End If
         If Not IsNothing(m_fontTitle) Then m_fontTitle.Dispose()
         If Not IsNothing(m_fontSubtitle) Then m_fontSubtitle.Dispose()
+        m_disposed = True
     End Sub
 
 End Class
@@ -235,6 +236,7 @@ Public Class CChecklistDocumentFooter
 
         ' -- clean up --
         font.Dispose()
+        sfRightAlign.Dispose()
 
         ' -- return --
         Return
@@ -375,13 +377,15 @@ Implements IDisposable
             If alt Then
                 ' For padding 4 the shaded band starts 2 units above startY and is cy + 2 tall.
                 altStart = padding / 2.0!
-                args.Graphics.FillRectangle( _
-                New SolidBrush(Color.FromArgb(255, 224, 224, 224)), _
-                New RectangleF( _
-                args.MarginBounds.Left, _
-                startY - altStart, _
-                args.MarginBounds.Right - args.MarginBounds.Left, _
-                cy + altStart))
+                Using shade As New SolidBrush(Color.FromArgb(255, 224, 224, 224))
+                    args.Graphics.FillRectangle( _
+                    shade, _
+                    New RectangleF( _
+                    args.MarginBounds.Left, _
+                    startY - altStart, _
+                    args.MarginBounds.Right - args.MarginBounds.Left, _
+                    cy + altStart))
+                End Using
             End If
 
             ' -- checkbox --
@@ -418,6 +422,7 @@ Implements IDisposable
 
         ' -- clean up objects --
         If Not IsNothing(m_font) Then m_font.Dispose()
+        m_disposed = True
 
         Return
     End Sub

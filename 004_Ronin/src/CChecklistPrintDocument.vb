@@ -40,10 +40,12 @@ Public Class CChecklistPrintDocument
 #Region " Override Methods "
 
     ''' <summary>
-    ''' Called before the first page is printed
+    ''' Called before the first page is printed; each print starts at page one and the first card
     ''' </summary>
     Protected Overrides Sub OnBeginPrint(ByVal args As PrintEventArgs)
         MyBase.OnBeginPrint(args)
+        m_page = 0
+        m_currentCard = 0
     End Sub ' OnBeginPrint
 
     ''' <summary>

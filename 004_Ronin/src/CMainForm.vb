@@ -889,8 +889,10 @@ Public Class CMainForm
         ' Download all the rulings and setup the full print functionallity
         dlg = New CRulingsBatchDownload(batch, m_dbs)
 
-        If dlg.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then _
+        If dlg.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then
+            dlg.Dispose()
             Return False
+        End If
 
         ' Handle each item 
         For Each queueItem In queue
@@ -1017,6 +1019,7 @@ Public Class CMainForm
         Dim dlg As New CPrintController(doc)
 
         dlg.ShowDialog(Me)
+        dlg.Dispose()
 
     End Sub
 

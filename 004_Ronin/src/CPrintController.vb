@@ -52,7 +52,14 @@ Public Class CPrintController
         Me.Close()
     End Sub
 
+    ''' <summary>
+    ''' Raised on the print thread; the page is shown from the UI thread, which pumps while it waits.
+    ''' </summary>
     Private Sub OnPageChange(ByVal page As Integer) Handles m_pc.PageNumberChange
+        If InvokeRequired Then
+            Invoke(New Action(Of Integer)(AddressOf OnPageChange), page)
+            Return
+        End If
         m_pageNumber.Text = "Page " & page.ToString
         Refresh()
     End Sub

@@ -66,7 +66,9 @@ Public Class CResListDocumentCardSection
 
         ' Render
         x += INDENT_WIDTH
-        ' The text is drawn starting at the indented x, with the same font used for measuring.
+        width -= INDENT_WIDTH
+        ' The text is drawn starting at the indented x, with the same font and width used for
+        ' measuring.
         height = gfx.MeasureString(m_text, m_font, width).Height
         rect = New RectangleF(x, y, width, height)
         gfx.DrawString(m_text, m_font, Brushes.Black, rect, StringFormat.GenericTypographic)

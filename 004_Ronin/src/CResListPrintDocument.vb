@@ -53,10 +53,13 @@ Public Class CResListPrintDocument
 #Region " Override Methods "
 
     ''' <summary>
-    ''' Called before the first page is printed
+    ''' Called before the first page is printed; each print starts at page one and the forbidden list
     ''' </summary>
     Protected Overrides Sub OnBeginPrint(ByVal args As PrintEventArgs)
         MyBase.OnBeginPrint(args)
+        m_page = 0
+        m_currentList = m_queue.ForbiddenCards
+        m_currentCard = 0
     End Sub ' OnBeginPrint
 
     ''' <summary>

@@ -108,6 +108,7 @@ Partial Public Class CRestrictionList : Inherits Form : Implements IDataBound
     ' finalize the binding
     '
     LoadComboBox()
+    m_tabs.TabPages.Clear()
 
     '
     ' release state
@@ -276,6 +277,7 @@ Partial Public Class CRestrictionList : Inherits Form : Implements IDataBound
     ' show the form with a dialog
     '
     controller.ShowDialog(Me)
+    controller.Dispose()
 
   End Sub
 

@@ -90,17 +90,20 @@ Public Class CRoninStatusBar : Inherits StatusBar
     End Sub
 
     Private Sub ProgressThreadProc(ByVal unused As Object)
+        ' This worker's own stop signal; the next Begin makes a new one for its own worker.
+        Dim stopEvent As Threading.AutoResetEvent = Me.m_stopEvent
+        ' Counted before the ack, so a worker that is finishing sees this one and keeps the bar.
+        Threading.Interlocked.Increment(CRoninStatusBar.s_refProgress)
         ' This must come before any Invoke. BeginNetworkOperation blocks the UI thread on this
         ' event, so Invoke would deadlock if it were still waiting.
         Me.m_ackEvent.Set()
-        Threading.Interlocked.Increment(CRoninStatusBar.s_refProgress)
         Try
             Me.Invoke(m_incProc, New Object() {0})
             Me.Invoke(m_showProc, New Object() {True})
         Catch
         End Try
         ' WaitOne returns False on timeout, so each timeout becomes one increment tick.
-        Do While Not m_stopEvent.WaitOne(CRoninStatusBar.PROGRESS_INCREMENT_TICK, False)
+        Do While Not stopEvent.WaitOne(CRoninStatusBar.PROGRESS_INCREMENT_TICK, False)
             Try
                 Me.Invoke(Me.m_incProc, New Object() {-1})
             Catch
@@ -137,6 +140,7 @@ Public Class CRoninStatusBar : Inherits StatusBar
             Exit Sub
         End If
         Me.Parent.Cursor = Cursors.AppStarting
+        Me.m_stopEvent = New Threading.AutoResetEvent(False)
         Threading.ThreadPool.QueueUserWorkItem(AddressOf Me.ProgressThreadProc)
         ' Blocks until the worker has started, so the shared count includes it before this
         ' returns.

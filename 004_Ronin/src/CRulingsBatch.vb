@@ -127,6 +127,7 @@ Public Class CRulingsBatch
                 Do While Not netRulings.WaitHandle.WaitOne(CRulingsBatch.WAIT_TIMEOUT, False)
                     Windows.Forms.Application.DoEvents()
                 Loop
+                netRulings.WaitHandle.Close()
                 If netRulings.Succeeded Then
                     Me.m_col(cardid) = netRulings.Rulings
                     action = Windows.Forms.DialogResult.OK

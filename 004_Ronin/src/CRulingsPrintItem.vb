@@ -77,9 +77,8 @@ Public Class CRulingsPrintItem : Implements IComparable
         If Not (TypeOf (obj) Is CRulingsPrintItem) Then Throw New ArgumentException
         item = obj
 
-        ' Uses a culture-sensitive comparison of names. If this item's Name is Nothing, the call
-        ' throws.
-        Return m_name.CompareTo(item.m_name)
+        ' Uses a culture-sensitive comparison of names; a Name left Nothing sorts first.
+        Return String.Compare(m_name, item.m_name)
     End Function
 
     ' static member functions

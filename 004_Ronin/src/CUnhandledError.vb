@@ -68,9 +68,9 @@ Public Class CUnhandledError
 
         sb.Append(ERROR_REPORT_LINK)
         sb.Append("&body=")
-        ' The full report is URL-encoded so its line breaks and brackets survive as the mailto
-        ' body parameter.
-        sb.Append(HttpUtility.UrlEncode(m_error.Text))
+        ' The full report is percent-encoded (a space as %20, which mail links read, not +) so its
+        ' line breaks and brackets survive as the mailto body parameter.
+        sb.Append(Uri.EscapeDataString(m_error.Text))
         Try
             ' If no mail handler is registered, Process.Start throws. The catch reports that
             ' instead of failing inside the crash dialog.

@@ -15,11 +15,14 @@ Public Class CSpoilerPrintDocument
 
 #Region "Overrides"
     ''' <summary>
-    ''' Responsible for doing whatever processing needs to occur before we print.
+    ''' Responsible for doing whatever processing needs to occur before we print: each print starts
+    ''' at page one and the first card.
     ''' </summary>
     ''' <param name="args"></param>
     Protected Overrides Sub OnBeginPrint(ByVal args As System.Drawing.Printing.PrintEventArgs)
         MyBase.OnBeginPrint(args)
+        m_page = 0
+        m_currentCard = 0
     End Sub
 
     ''' <summary>
@@ -78,8 +81,9 @@ Public Class CSpoilerPrintDocument
             Dim sectionHeight As Single = section.CalculateHeight(args)
 
             ' See if we have enough room in this page to render this section.  Otherwise, punt to
-            ' another page.
-            If ((top + sectionHeight) > bottom) Then
+            ' another page, unless it is the first card of a page after the first: it would fit on
+            ' no page, so it is drawn, cut at the page's end.
+            If ((top + sectionHeight) > bottom) AndAlso Not (bFirstItem AndAlso m_page > 1) Then
                 section.Dispose()
 
                 ' The card that did not fit is not counted, so it starts the next page.

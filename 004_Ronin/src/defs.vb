@@ -79,9 +79,20 @@ Public Class CMain
                 Dim faultstr As String
 
                 splash.StatusMessage = "Checking for updates"
-                check = CheckForDatabaseUpdates(splash)
+                Try
+                    check = CheckForDatabaseUpdates(splash)
+                Catch ex As Exception
+                    'as when the ping fails, the user is told and we run offline
+                    faultstr = "The check for updates could not reach the RONIN web service." & vbCrLf & vbCrLf & _
+                                "[" & ex.Source & "]: " & ex.Message & vbCrLf & vbCrLf & _
+                                Chr(149) & " Offline Mode will now be automatically enabled."
 
-                If Not IsNothing(check.MD5) AndAlso _
+                    MessageBox.Show(splash, faultstr, "RONIN", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    CGlobals.Options.Startup.OfflineMode = True
+                End Try
+
+                If Not IsNothing(check) AndAlso _
+                    Not IsNothing(check.MD5) AndAlso _
                     check.MD5.Length > 0 AndAlso _
                     String.Compare(check.MD5, CDataFileManager.MasterMD5, True) <> 0 Then
 
