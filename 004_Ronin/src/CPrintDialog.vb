@@ -194,14 +194,15 @@ Partial Public Class CPrintDialog
 
         ' Setting Checked in code runs the matching CheckedChanged handler, which sets m_sel and
         ' the enabled states. The priority is card, then set rulings, then favorites, then the
-        ' complete booklet.
+        ' complete booklet; offline, with none of the others, nothing is checked and OK stays
+        ' disabled.
         If selCardAvail Then
             m_selectedCard.Checked = True
         ElseIf selSetAvail Then
             m_setRulings.Checked = True
         ElseIf favAvail Then
             m_favoritesFolder.Checked = True
-        Else
+        ElseIf m_allRulings.Enabled Then
             m_allRulings.Checked = True
         End If
     End Sub

@@ -76,6 +76,7 @@ Public Class CResListDocumentFooter
 
         ' Cleanup
         fontFooter.Dispose()
+        formatFooter.Dispose()
     End Sub ' DrawFooter
 
 #End Region

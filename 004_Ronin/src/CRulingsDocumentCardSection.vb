@@ -59,7 +59,7 @@ Public Class CRulingsDocumentCardSection
         height += 1
         height += gfx.MeasureString(m_item.Stats, m_fontStats, width).Height
         height += 4
-        height += gfx.MeasureString(m_item.Text, m_fontText, width).Height
+        height += gfx.MeasureString(m_item.Text.Replace(ControlChars.CrLf & "- ", ControlChars.CrLf & CGlobals.BulletChar & " "), m_fontText, width).Height
 
         ' Return the value
         Return height

@@ -179,6 +179,7 @@ Public Class CMain
         Catch cancel As Exception
             Dim err As CUnhandledError
 
+            splash.Dispose()
             err = New CUnhandledError(cancel)
             err.ShowDialog()
             err.Dispose()
@@ -359,6 +360,7 @@ Public Class CMain
 
             MessageBox.Show(splash, msg, "Update Operation Failed", _
                                 MessageBoxButtons.OK, MessageBoxIcon.Error)
+            IO.File.Delete(file)
         Else
             splash.StatusMessage = "Installing update(s)"
 
