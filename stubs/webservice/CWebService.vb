@@ -1,5 +1,5 @@
 ' Stand-in for the rulings/update web service (usn:brinonex.webservices.yugioh) that RONIN's
-' client (003) calls at http://www.eltanor.example/. It is not that service: a loopback HTTP
+' client calls at http://www.eltanor.example/. It is not that service: a loopback HTTP
 ' server that the program reaches as its HTTP proxy (http_proxy or the manual proxy), answering
 ' the SOAP 1.1 RPC/encoded calls from rulings.xml and from the Card Registry file it is given,
 ' and serving that file for download.
