@@ -12,9 +12,6 @@ Public Class CWebServices
   ''' proxy and keep-alive chosen here are applied. Non-HTTP requests come back unchanged.
   ''' </summary>
   Protected Overrides Function GetWebRequest(ByVal reqUri As Uri) As WebRequest
-    Dim checkRevocation As Boolean = ServicePointManager.CheckCertificateRevocationList
-    Dim connectionLimit As Integer = ServicePointManager.DefaultConnectionLimit
-
     Dim request As WebRequest = WebRequest.Create(reqUri)
     Dim httpRequest As HttpWebRequest
 
