@@ -64,7 +64,7 @@ Public Class CDataHelp
 		Dim leftCount As Integer
 		Dim result As ArrayList
 		Dim rightCount As Integer
-		Dim rowMaxCount As Integer = 0
+		Dim irowRight As Integer = 0
 		Dim rowLeft As Object
 		Dim rowRight As Object
 		Dim rowIsSmaller As Integer
@@ -78,10 +78,10 @@ Public Class CDataHelp
 		rightCount = right.Count
 
 		result = New ArrayList(Math.Max(leftCount, rightCount))
-		While irow < leftCount AndAlso rowMaxCount < rightCount
+		While irow < leftCount AndAlso irowRight < rightCount
 
 			rowLeft = left(irow)
-			rowRight = right(rowMaxCount)
+			rowRight = right(irowRight)
 			rowIsSmaller = comparer.Compare(rowLeft, rowRight)
 
 			If rowIsSmaller < 0 Then
@@ -91,10 +91,10 @@ Public Class CDataHelp
 				' they are the same, and should be added
 				result.Add(rowLeft)
 				irow = irow + 1
-				rowMaxCount = rowMaxCount + 1
+				irowRight = irowRight + 1
 			Else
 				' the right row is smaller; go to the next right row
-				rowMaxCount = rowMaxCount + 1
+				irowRight = irowRight + 1
 			End If
 		End While
 
@@ -111,7 +111,7 @@ Public Class CDataHelp
 		Dim leftCount As Integer
 		Dim result As ArrayList
 		Dim rightCount As Integer
-		Dim rowMaxCount As Integer = 0
+		Dim irowRight As Integer = 0
 		Dim rowLeft As Object
 		Dim rowRight As Object
 		Dim rowIsSmaller As Integer
@@ -125,10 +125,10 @@ Public Class CDataHelp
 		rightCount = right.Count
 
 		result = New ArrayList(Math.Max(leftCount, rightCount))
-		While irow < leftCount AndAlso rowMaxCount < rightCount
+		While irow < leftCount AndAlso irowRight < rightCount
 
 			rowLeft = left(irow)
-			rowRight = right(rowMaxCount)
+			rowRight = right(irowRight)
 			rowIsSmaller = comparer.Compare(rowLeft, rowRight)
 
 			If rowIsSmaller < 0 Then
@@ -139,7 +139,7 @@ Public Class CDataHelp
 				result.Add(rowLeft)
 
 				' get ready for the next right row, we are done with this one
-				rowMaxCount = rowMaxCount + 1
+				irowRight = irowRight + 1
 
 				' go to the next left row, and add the following left rows that match it
 				irow = irow + 1
@@ -151,7 +151,7 @@ Public Class CDataHelp
 				End While
 			Else
 				' the right row is smaller; go to the next right row
-				rowMaxCount = rowMaxCount + 1
+				irowRight = irowRight + 1
 			End If
 
 		End While
@@ -168,7 +168,7 @@ Public Class CDataHelp
 		Dim leftCount As Integer
 		Dim result As ArrayList
 		Dim rightCount As Integer
-		Dim rowMaxCount As Integer = 0
+		Dim irowRight As Integer = 0
 		Dim rowLeft As Object
 		Dim rowRight As Object
 
@@ -181,10 +181,10 @@ Public Class CDataHelp
 		rightCount = right.Count
 
 		result = New ArrayList((leftCount + rightCount))
-		While irow < leftCount AndAlso rowMaxCount < rightCount
+		While irow < leftCount AndAlso irowRight < rightCount
 
 			rowLeft = left(irow)
-			rowRight = right(rowMaxCount)
+			rowRight = right(irowRight)
 			' On ties the left item is taken first, so equal items keep left-before-right
 			' order.
 			If comparer.Compare(rowLeft, rowRight) <= 0 Then
@@ -194,7 +194,7 @@ Public Class CDataHelp
 			Else
 				' add the row to the output and proceed to the next right row
 				result.Add(rowRight)
-				rowMaxCount = rowMaxCount + 1
+				irowRight = irowRight + 1
 			End If
 
 		End While
@@ -206,8 +206,8 @@ Public Class CDataHelp
 			result.Add(left(irow))
 		Next
 		' add any remaining right rows to the output
-		For rowMaxCount = rowMaxCount To rightCount - 1
-			result.Add(right(rowMaxCount))
+		For irowRight = irowRight To rightCount - 1
+			result.Add(right(irowRight))
 		Next
 
 		Return result
