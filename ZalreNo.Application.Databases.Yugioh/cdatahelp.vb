@@ -67,7 +67,7 @@ Public Class CDataHelp
 		Dim irowRight As Integer = 0
 		Dim rowLeft As Object
 		Dim rowRight As Object
-		Dim rowIsSmaller As Integer
+		Dim comparison As Integer
 
 		If sort = True Then
 			left.Sort(comparer)
@@ -82,12 +82,12 @@ Public Class CDataHelp
 
 			rowLeft = left(irow)
 			rowRight = right(irowRight)
-			rowIsSmaller = comparer.Compare(rowLeft, rowRight)
+			comparison = comparer.Compare(rowLeft, rowRight)
 
-			If rowIsSmaller < 0 Then
+			If comparison < 0 Then
 				' the left row is smaller; go to the next left row
 				irow = irow + 1
-			ElseIf rowIsSmaller = 0 Then
+			ElseIf comparison = 0 Then
 				' they are the same, and should be added
 				result.Add(rowLeft)
 				irow = irow + 1
@@ -114,7 +114,7 @@ Public Class CDataHelp
 		Dim irowRight As Integer = 0
 		Dim rowLeft As Object
 		Dim rowRight As Object
-		Dim rowIsSmaller As Integer
+		Dim comparison As Integer
 
 		If sort = True Then
 			left.Sort(comparer)
@@ -129,12 +129,12 @@ Public Class CDataHelp
 
 			rowLeft = left(irow)
 			rowRight = right(irowRight)
-			rowIsSmaller = comparer.Compare(rowLeft, rowRight)
+			comparison = comparer.Compare(rowLeft, rowRight)
 
-			If rowIsSmaller < 0 Then
+			If comparison < 0 Then
 				' the left row is smaller; go to the next left row
 				irow = irow + 1
-			ElseIf rowIsSmaller = 0 Then
+			ElseIf comparison = 0 Then
 				' they are the same, so the left row is added
 				result.Add(rowLeft)
 
