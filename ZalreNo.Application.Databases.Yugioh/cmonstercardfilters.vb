@@ -18,16 +18,16 @@ Public Class CMonsterCardFilters
         Dim attrs As String = m_attrs.ToString()
         Dim types As String = m_cardTypes.ToString()
         Dim stats As String = m_stats.ToString()
-        ' series holds the monster type filter's output. Each child returns an empty string
+        ' Each child returns an empty string
         ' when it is not in use, so only active children are joined.
-        Dim series As String = m_types.ToString()
+        Dim monsterTypes As String = m_types.ToString()
 
         '' Determine if the filters are empty, if they aren't add them to the 
         '' return string
         If attrs.Length > 0 Then strRet += (attrs + " and ")
         If types.Length > 0 Then strRet += (types + " and ")
         If stats.Length > 0 Then strRet += (stats + " and ")
-        If series.Length > 0 Then strRet += (series + " and ")
+        If monsterTypes.Length > 0 Then strRet += (monsterTypes + " and ")
 
         ' When all four children are unused, this object adds no monster condition.
         If strRet.Length = 0 Then Return strRet
