@@ -24,9 +24,9 @@ Public Class CMonsterStatFilters
     '' The default value for the three comparisons - we use this to determine whether
     '' or not the filter is used - filtering code should keep in mind that filters
     '' based on these values could be used to search for these values
-    Private m_attack As Int32 = 9999
-    Private m_defense As Int32 = 9999
-    Private m_level As Int32 = 9999
+    Private m_attack As Int32 = Constants.AnyAtkDef
+    Private m_defense As Int32 = Constants.AnyAtkDef
+    Private m_level As Int32 = Constants.AnyLevel
 
     '' By default, we want to use equals for the operation - this may differ 
     '' depending on what the user wants
@@ -91,18 +91,18 @@ Public Class CMonsterStatFilters
 
         ' 9999 means a stat is not in use, so a search for exactly 9999 cannot be expressed.
         ' With all three unused, this filter adds no condition at all.
-        If m_attack = 9999 AndAlso m_defense = 9999 AndAlso m_level = 9999 Then Return String.Empty
+        If m_attack = Constants.AnyAtkDef AndAlso m_defense = Constants.AnyAtkDef AndAlso m_level = Constants.AnyLevel Then Return String.Empty
 
         ' Every stat in use is joined with " and ", so a card must satisfy all of them.
-        If m_attack <> 9999 Then
+        If m_attack <> Constants.AnyAtkDef Then
             strRet += (MakeColumnFilter(COLUMN_ATTACK, m_opAttack, m_attack) + " and ")
         End If
 
-        If m_defense <> 9999 Then
+        If m_defense <> Constants.AnyAtkDef Then
             strRet += (MakeColumnFilter(COLUMN_DEFENSE, m_opDefense, m_defense) + " and ")
         End If
 
-        If m_level <> 9999 Then
+        If m_level <> Constants.AnyLevel Then
             strRet += (MakeColumnFilter(COLUMN_LEVEL, m_opLevel, m_level) + " and ")
         End If
 
