@@ -294,7 +294,7 @@ Public MustInherit Class CDataRowView
 
 		descriptors = New PropertyDescriptorCollection(CType(Nothing, PropertyDescriptor()))
 		For Each dc In m_table.Columns
-			descriptors.Add(New CDataRowViewRowPD(CType(dc, DataColumn)))
+			descriptors.Add(New CDataRowViewRowPD(dc))
 		Next
 
 		Return descriptors
