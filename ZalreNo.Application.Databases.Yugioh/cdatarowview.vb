@@ -195,7 +195,7 @@ Public MustInherit Class CDataRowView
 
 	Public Sub ApplySort(ByVal prop As System.ComponentModel.PropertyDescriptor, ByVal dir As System.ComponentModel.ListSortDirection) Implements IBindingList.ApplySort
 		Dim dc As DataColumn
-		Dim rowq As RowComparer
+		Dim comparer As RowComparer
 
 		' The column is matched by the descriptor's name, so any descriptor named after a
 		' column of this table can sort. An unknown name returns Nothing, and the order and
@@ -203,10 +203,10 @@ Public MustInherit Class CDataRowView
 		dc = m_table.Columns((prop).Name)
 		If IsNothing(dc) Then Exit Sub
 
-		rowq = New RowComparer(dc, dir)
+		comparer = New RowComparer(dc, dir)
 		' ArrayList.Sort is not stable, so rows with equal keys may change their relative
 		' order from one sort to the next.
-		m_rows.Sort(rowq)
+		m_rows.Sort(comparer)
 
 		' No ListChanged event is raised here. Bound controls see the new order only when they
 		' read the list again.
