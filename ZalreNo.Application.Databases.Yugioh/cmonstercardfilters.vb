@@ -18,8 +18,7 @@ Public Class CMonsterCardFilters
         Dim attrs As String = m_attrs.ToString()
         Dim types As String = m_cardTypes.ToString()
         Dim stats As String = m_stats.ToString()
-        ' Each child returns an empty string
-        ' when it is not in use, so only active children are joined.
+        ' Each child returns an empty string when it is not in use, so only active children are joined.
         Dim monsterTypes As String = m_types.ToString()
 
         '' Determine if the filters are empty, if they aren't add them to the 
