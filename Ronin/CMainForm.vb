@@ -875,7 +875,6 @@ Public Class CMainForm
         Dim dlg As CRulingsBatchDownload
         Dim queueItem As CRulingsPrintItem
         Dim item As CRulingsPrintItem
-        Dim cardId As String
         Dim i As Integer
         Dim rulings() As String
 
@@ -905,10 +904,7 @@ Public Class CMainForm
 
                 For i = 0 To rulings.Length - 1
 
-                    ' Each entry is a ruling string queued for printing, despite the variable
-                    ' name.
-                    cardId = rulings(i)
-                    queueItem.RulingsQueue.Enqueue(cardId)
+                    queueItem.RulingsQueue.Enqueue(rulings(i))
 
                 Next
 
