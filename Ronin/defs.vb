@@ -151,11 +151,11 @@ Public Class CMain
             End Try
 
 
-        Catch cancel As Exception
+        Catch ex As Exception
             Dim err As CUnhandledError
 
             splash.Dispose()
-            err = New CUnhandledError(cancel)
+            err = New CUnhandledError(ex)
             err.ShowDialog()
             err.Dispose()
 
@@ -176,11 +176,11 @@ Public Class CMain
             'now execute our form's main loop
             Application.Run(form)
 
-        Catch cancel As Exception
+        Catch ex As Exception
             Dim err As CUnhandledError
 
             splash.Dispose()
-            err = New CUnhandledError(cancel)
+            err = New CUnhandledError(ex)
             err.ShowDialog()
             err.Dispose()
         End Try
