@@ -54,7 +54,7 @@ Public Class CRoninStatusBar : Inherits StatusBar
     ''' </summary>
     Private Const PROGRESS_INCREMENT_TICK As Integer = 40, PROGRESS_SNAP_SLEEP As Integer = 250
     Private Const ERROR_ICON_NORMAL As String = "NETHOOD.ICO", ERROR_TIP_NORMAL As String = "Network Status", _
-                  ERROR_ICON_ICON As String = "W95MBX03.ICO", _
+                  ERROR_ICON_ERROR As String = "W95MBX03.ICO", _
                   ERROR_ICON_TOOLTIP As String = "Error(s) occurred.  Double-Click for more information."
     Private Const ICON_PANEL_WIDTH As Integer = 31
 
@@ -211,7 +211,7 @@ Public Class CRoninStatusBar : Inherits StatusBar
         Try
             ' Icons are embedded resources looked up by this type. A load failure is swallowed and
             ' leaves the icon Nothing.
-            Me.m_errIcon = New Icon(Me.GetType(), CRoninStatusBar.ERROR_ICON_ICON)
+            Me.m_errIcon = New Icon(Me.GetType(), CRoninStatusBar.ERROR_ICON_ERROR)
             Me.m_stdIcon = New Icon(Me.GetType(), CRoninStatusBar.ERROR_ICON_NORMAL)
         Catch
         End Try
