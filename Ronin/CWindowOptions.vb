@@ -232,7 +232,7 @@ Public Class CWindowOptions
     ''' </summary>
     Public Property SplitPercent() As Single
         Get
-            Return CSng(m_splitPercent / 100.0!)
+            Return m_splitPercent / 100.0!
         End Get
         Set(ByVal Value As Single)
             m_splitPercent = CInt(Value * 100)
