@@ -14,7 +14,7 @@ Public Class CSpoilerPrintItems
 
         ' The GUID is written in "D" form inside a quoted literal of a DataTable filter
         ' expression.
-        drInfo = dbs.Tables.Series.Select("seriesid = '" & CType(seriesid.ToString("D"), String) & "'")
+        drInfo = dbs.Tables.Series.Select("seriesid = '" & seriesid.ToString("D") & "'")
         If (IsNothing(drInfo)) Then Return
         ' Exactly one matching series is required; none or several leave Code and Description as
         ' Nothing and Items empty.
@@ -91,7 +91,7 @@ Public Class CSpoilerPrintItem
         Dim drParent As DataRow
         Dim item As New CSpoilerPrintItem
 
-        drInfo = dbs.Tables.Print.Select("printid = '" & CType(printid.ToString("D"), String) & "'")
+        drInfo = dbs.Tables.Print.Select("printid = '" & printid.ToString("D") & "'")
         If (drInfo.Length > 0) Then
             item.CardID = CType(drInfo(0)(COLUMN_CARDID), Guid)
             item.PrintID = CType(drInfo(0)(COLUMN_PRINTID), Guid)
