@@ -73,7 +73,6 @@ Public Class CChecklistPrintDocument
         MyBase.OnPrintPage(args)
 
         ' Variables
-        Dim gfx As Graphics = args.Graphics
         Dim y As Single = args.MarginBounds.Top
         Dim y_footer As Single = CChecklistDocumentFooter.CalculateHeight(args)
         ' Card sections must end above this line, which leaves room for the footer plus one

@@ -88,7 +88,6 @@ Public Class CResListPrintDocument
         MyBase.OnPrintPage(args)
 
         ' Variables
-        Dim gfx As Graphics = args.Graphics
         Dim y As Single = args.MarginBounds.Top
         Dim y_footer As Single = CResListDocumentFooter.CalculateHeight(args)
         Dim y_bottom As Single = args.MarginBounds.Bottom - y_footer - SECTION_VERT_PADDING

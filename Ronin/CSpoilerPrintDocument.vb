@@ -47,8 +47,6 @@ Public Class CSpoilerPrintDocument
         m_page += 1
         MyBase.OnPrintPage(args)
 
-        Dim gfx As Graphics = args.Graphics
-
         Dim top As Single = args.MarginBounds.Top
         Dim footerHeight As Single = CSpoilerDocumentFooter.CalculateHeight(args)
         ' Space available above the footer, less one padding. Example: a margin bottom of 1000 and
