@@ -254,7 +254,7 @@ Implements IDisposable
     ''' <summary>
     ''' Rows use a 9-point font.
     ''' </summary>
-    Private Const FONTSIZE_8POINT As Single = 9.0!
+    Private Const FONTSIZE_9POINT As Single = 9.0!
     Private Const CHECKBOX_COLUMN_WIDTH As Integer = 25
     Private Const COLUMN_PADDING As Integer = 4
 
@@ -307,7 +307,7 @@ Implements IDisposable
         ' -- initialize display objects --
         m_font = New System.Drawing.Font( _
          CGlobals.PrintFont.FontFamily, _
-         FONTSIZE_8POINT, _
+         FONTSIZE_9POINT, _
          System.Drawing.FontStyle.Regular _
          )
 

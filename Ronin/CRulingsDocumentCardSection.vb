@@ -9,7 +9,7 @@ Public Class CRulingsDocumentCardSection
     Implements IDisposable
 
     ' CLASS CONSTANTS
-    Private Const FONTSIZE_12POINT As Single = 11.0F       ' Font size for the card name
+    Private Const FONTSIZE_11POINT As Single = 11.0F       ' Font size for the card name
     Private Const FONTSIZE_8POINT As Single = 8.0F         ' 8 point font for the stats and the text
 
     ' MEMBER VARIABLES
@@ -31,7 +31,7 @@ Public Class CRulingsDocumentCardSection
     ''' <param name="item">The item to display</param>
     Public Sub New(ByVal item As CRulingsPrintItem)
         m_item = item
-        m_fontName = New Font(CGlobals.PrintFont.FontFamily, FONTSIZE_12POINT, FontStyle.Bold)
+        m_fontName = New Font(CGlobals.PrintFont.FontFamily, FONTSIZE_11POINT, FontStyle.Bold)
         m_fontStats = New Font(CGlobals.PrintFont.FontFamily, FONTSIZE_8POINT, FontStyle.Regular)
         m_fontText = New Font(CGlobals.PrintFont.FontFamily, FONTSIZE_8POINT, FontStyle.Regular)
     End Sub ' New

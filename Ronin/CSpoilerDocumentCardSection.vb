@@ -7,7 +7,7 @@ Imports System.Drawing.Printing
 ''' </summary>
 Public Class CSpoilerDocumentCardSection : Implements IDisposable
     ' constants
-    Private Const FONTSIZE_12POINT As Single = 11
+    Private Const FONTSIZE_11POINT As Single = 11
     Private Const FONTSIZE_8POINT As Single = 8
 
     ' private members
@@ -40,7 +40,7 @@ Public Class CSpoilerDocumentCardSection : Implements IDisposable
         Else
             m_passcodeLine = m_item.Print
         End If
-        m_fontName = New Font(CGlobals.PrintFont.FontFamily, FONTSIZE_12POINT, FontStyle.Bold)
+        m_fontName = New Font(CGlobals.PrintFont.FontFamily, FONTSIZE_11POINT, FontStyle.Bold)
         m_fontStats = New Font(CGlobals.PrintFont.FontFamily, FONTSIZE_8POINT, FontStyle.Regular)
         m_fontText = New Font(CGlobals.PrintFont.FontFamily, FONTSIZE_8POINT, FontStyle.Regular)
         m_fontPasscode = New Font(CGlobals.PrintFont.FontFamily, FONTSIZE_8POINT, FontStyle.Regular)
