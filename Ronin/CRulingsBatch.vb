@@ -14,8 +14,8 @@ Public Class CRulingsBatch
     ''' once.
     ''' </summary>
     Private Class CNetRulings : Implements IWebRequestHandler
-        Public Sub New(ByVal cardid As String)
-            Me.m_cardid = cardid
+        Public Sub New(ByVal cardName As String)
+            Me.m_cardName = cardName
         End Sub
 
 #Region "IWebRequestHandler Implementation"
@@ -47,9 +47,9 @@ Public Class CRulingsBatch
         End Sub
 #End Region
 #Region "Public Properties"
-        Public ReadOnly Property CardID() As String
+        Public ReadOnly Property CardName() As String
             Get
-                Return Me.m_cardid
+                Return Me.m_cardName
             End Get
         End Property
         Public ReadOnly Property [Error]() As System.Exception
@@ -75,7 +75,7 @@ Public Class CRulingsBatch
 #End Region
 
 #Region "Private Members"
-        Private m_cardid As String
+        Private m_cardName As String
         Private m_evt As New AutoResetEvent(False)
         Private m_success As Boolean = False
         Private m_rulings As String()
