@@ -101,7 +101,7 @@ Public Class CRulingsBatch
     ''' Returns OK when the last card succeeded and Cancel when the user stops the batch. With no
     ''' cards it returns DialogResult.None.
     ''' </summary>
-    Public Function DownloadAll(ByVal parentForm As Windows.Forms.Form, ByVal temp As CDatabase) As Windows.Forms.DialogResult
+    Public Function DownloadAll(ByVal parentForm As Windows.Forms.Form, ByVal dbs As CDatabase) As Windows.Forms.DialogResult
         Dim action As DialogResult
         Dim netRulings As CNetRulings, req As CWebRequestContext
         Dim cardid As Guid, cardName As String, msg As String
@@ -112,7 +112,7 @@ Public Class CRulingsBatch
         For Each cardid In buf
             action = Windows.Forms.DialogResult.Retry
             Do
-                cardName = temp.GetCardDisplayInfo(cardid).Name
+                cardName = dbs.GetCardDisplayInfo(cardid).Name
                 RaiseEvent BeginDownload(cardName)
 
                 ' Each attempt needs a new handler, because the old event and result belong to the
