@@ -64,8 +64,8 @@ Public Class CChecklistPrintDocument
     '''     each page in the order that they are rendered in this function.
     ''' </remarks>
     Protected Overrides Sub OnPrintPage(ByVal args As PrintPageEventArgs)
-        ' Calculate the item indenting
-        Dim left As Boolean
+        ' Every other row is shaded
+        Dim alt As Boolean
 
         m_page += 1
 
@@ -106,14 +106,14 @@ Public Class CChecklistPrintDocument
             End If
 
             ' Draw the section
-            y += (s_card.Render(args, y, left, SECTION_VERT_PADDING_CARDS) + SECTION_VERT_PADDING_CARDS)
+            y += (s_card.Render(args, y, alt, SECTION_VERT_PADDING_CARDS) + SECTION_VERT_PADDING_CARDS)
             s_card.Dispose()
 
             ' Increment by 1
             m_currentCard += 1
 
-            ' Toggle the indent setting
-            left = Not left
+            ' Toggle the shading
+            alt = Not alt
         End While
 
         ' Always draw the footer
