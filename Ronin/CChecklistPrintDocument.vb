@@ -74,10 +74,10 @@ Public Class CChecklistPrintDocument
 
         ' Variables
         Dim y As Single = args.MarginBounds.Top
-        Dim y_footer As Single = CChecklistDocumentFooter.CalculateHeight(args)
+        Dim h_footer As Single = CChecklistDocumentFooter.CalculateHeight(args)
         ' Card sections must end above this line, which leaves room for the footer plus one
         ' section gap. Example: a margin bottom of 1000 and a footer of 60 give a limit of 928.
-        Dim y_bottom As Single = args.MarginBounds.Bottom - y_footer - SECTION_VERT_PADDING
+        Dim y_bottom As Single = args.MarginBounds.Bottom - h_footer - SECTION_VERT_PADDING
 
         ' Header
         If m_page = 1 Then
@@ -117,7 +117,7 @@ Public Class CChecklistPrintDocument
         End While
 
         ' Always draw the footer
-        CChecklistDocumentFooter.DrawFooter(args, args.MarginBounds.Bottom - y_footer, m_page)
+        CChecklistDocumentFooter.DrawFooter(args, args.MarginBounds.Bottom - h_footer, m_page)
     End Sub ' OnPrintPage
 
 #End Region

@@ -89,8 +89,8 @@ Public Class CResListPrintDocument
 
         ' Variables
         Dim y As Single = args.MarginBounds.Top
-        Dim y_footer As Single = CResListDocumentFooter.CalculateHeight(args)
-        Dim y_bottom As Single = args.MarginBounds.Bottom - y_footer - SECTION_VERT_PADDING
+        Dim h_footer As Single = CResListDocumentFooter.CalculateHeight(args)
+        Dim y_bottom As Single = args.MarginBounds.Bottom - h_footer - SECTION_VERT_PADDING
 
         ' Header
         If (m_page = 1) Then
@@ -162,7 +162,7 @@ Public Class CResListPrintDocument
         End While
 
         ' Always draw the footer
-        CResListDocumentFooter.DrawFooter(args, args.MarginBounds.Bottom - y_footer, m_page)
+        CResListDocumentFooter.DrawFooter(args, args.MarginBounds.Bottom - h_footer, m_page)
     End Sub ' OnPrintPage
 
 #End Region
