@@ -130,20 +130,20 @@ Partial Public Class CPrintDialog
         Handles m_folderList.EnabledChanged
 
         Dim i As ListViewItem
-        Dim c2 As System.Drawing.Color
-        Dim c1 As System.Drawing.Color
+        Dim back As System.Drawing.Color
+        Dim fore As System.Drawing.Color
 
         If m_folderList.Enabled Then
-            c1 = Me.m_folderList.ForeColor
-            c2 = Me.m_folderList.BackColor
+            fore = Me.m_folderList.ForeColor
+            back = Me.m_folderList.BackColor
         Else
-            c1 = SystemColors.GrayText
-            c2 = SystemColors.Control
+            fore = SystemColors.GrayText
+            back = SystemColors.Control
         End If
 
         For Each i In m_folderList.Items
-            i.ForeColor = c1
-            i.BackColor = c2
+            i.ForeColor = fore
+            i.BackColor = back
         Next
     End Sub
 
