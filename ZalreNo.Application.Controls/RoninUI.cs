@@ -13,7 +13,7 @@ namespace ZalreNo.Application.Controls
 		[return: MarshalAs(UnmanagedType.U1)]
 		public unsafe static bool PostWindowMessage(System.IntPtr hwnd, int msg, System.IntPtr wParam, System.IntPtr lParam)
 		{
-			return (Module.PostMessageA((HWND__*)hwnd.ToPointer(), (uint)msg, (uint)wParam.ToInt32(), 
+			return (NativeMethods.PostMessageA((HWND__*)hwnd.ToPointer(), (uint)msg, (uint)wParam.ToInt32(), 
 				(int)lParam.ToInt32()) == 1);
 		}
 
@@ -333,7 +333,7 @@ namespace ZalreNo.Application.Controls
 			System.IntPtr thisHwnd = Handle;			
 			// Sends WM_CHAR (0x102) with a backspace after clearing, with lParam giving a repeat
 			// count of 1 and scan code 1.
-			Module.SendMessageA((HWND__*)thisHwnd.ToPointer(), 
+			NativeMethods.SendMessageA((HWND__*)thisHwnd.ToPointer(), 
 				0x102, 8, 0x010001);
 		}
 
@@ -616,11 +616,11 @@ namespace ZalreNo.Application.Controls
 			base.OnHandleCreated(pArgs);
 			System.IntPtr thisHwnd = base.Handle;			
 			HWND__* thisWnd = (HWND__*)thisHwnd.ToPointer();
-			int ex = Module.SendMessageA(thisWnd, (uint)Windows.Constants.Messages.LVM_GETEXTENDEDLISTVIEWSTYLE, 0, 0);
+			int ex = NativeMethods.SendMessageA(thisWnd, (uint)Windows.Constants.Messages.LVM_GETEXTENDEDLISTVIEWSTYLE, 0, 0);
 			// 0x10000 adds the double-buffer extended style while keeping whatever extended styles
 			// are already set.
 			uint flagsEx = (uint)(ex | 0x10000);
-			Module.SendMessageA(thisWnd, (uint)Windows.Constants.Messages.LVM_SETEXTENDEDLISTVIEWSTYLE, 0, (int)flagsEx);			
+			NativeMethods.SendMessageA(thisWnd, (uint)Windows.Constants.Messages.LVM_SETEXTENDEDLISTVIEWSTYLE, 0, (int)flagsEx);			
 		}
 
 		unsafe protected override void WndProc(ref Message pMessage)
@@ -786,9 +786,9 @@ namespace ZalreNo.Application.Controls
 			base.OnHandleCreated(pArgs);
 			System.IntPtr thisPtr = base.Handle;
 			HWND__ * thisHwnd = (HWND__ *)thisPtr.ToPointer();
-			int ex = Module.SendMessageA(thisHwnd, (uint)Windows.Constants.Messages.LVM_GETEXTENDEDLISTVIEWSTYLE, 0, 0);
+			int ex = NativeMethods.SendMessageA(thisHwnd, (uint)Windows.Constants.Messages.LVM_GETEXTENDEDLISTVIEWSTYLE, 0, 0);
 			uint styleEx = (uint)(ex | 0x10000);
-			Module.SendMessageA(thisHwnd, (uint)Windows.Constants.Messages.LVM_SETEXTENDEDLISTVIEWSTYLE, 0, (int)styleEx);			
+			NativeMethods.SendMessageA(thisHwnd, (uint)Windows.Constants.Messages.LVM_SETEXTENDEDLISTVIEWSTYLE, 0, (int)styleEx);			
 		}
 
 		protected override void WndProc(ref Message pMessage)

@@ -32,7 +32,7 @@ namespace ZalreNo.Application.Controls
             // not exist the address stays zero and the splash paints itself.
             try
             {
-                s_pUpdateLayeredWindow = Module.GetProcAddress(Module.LoadLibraryA("user32.dll"), "UpdateLayeredWindow");
+                s_pUpdateLayeredWindow = NativeMethods.GetProcAddress(NativeMethods.LoadLibraryA("user32.dll"), "UpdateLayeredWindow");
             }
             catch (DllNotFoundException)
             {
@@ -290,10 +290,10 @@ namespace ZalreNo.Application.Controls
 			if (pImage == null)
 				return;
 
-			IntPtr hScreenDC = Module.GetDC(IntPtr.Zero);
-			IntPtr hMemDC = Module.CreateCompatibleDC(hScreenDC);
+			IntPtr hScreenDC = NativeMethods.GetDC(IntPtr.Zero);
+			IntPtr hMemDC = NativeMethods.CreateCompatibleDC(hScreenDC);
 			IntPtr hBitmap = pImage.GetHbitmap(Color.FromArgb(0));
-			IntPtr hOldBitmap = Module.SelectObject(hMemDC, hBitmap);
+			IntPtr hOldBitmap = NativeMethods.SelectObject(hMemDC, hBitmap);
 			Size size = pImage.Size;
 			Point source = Point.Empty;
 			// BLENDFUNCTION: AC_SRC_OVER, constant alpha 255, AC_SRC_ALPHA (per-pixel alpha).
@@ -304,10 +304,10 @@ namespace ZalreNo.Application.Controls
 			UpdateLayeredWindowProc pUpdateLayeredWindow = (UpdateLayeredWindowProc)Marshal.GetDelegateForFunctionPointer(s_pUpdateLayeredWindow, typeof(UpdateLayeredWindowProc));
 			pUpdateLayeredWindow(Handle, hScreenDC, null, &size, hMemDC, &source, 0, &blend, ULW_ALPHA);
 
-			Module.SelectObject(hMemDC, hOldBitmap);
-			Module.DeleteObject(hBitmap);
-			Module.DeleteDC(hMemDC);
-			Module.ReleaseDC(IntPtr.Zero, hScreenDC);
+			NativeMethods.SelectObject(hMemDC, hOldBitmap);
+			NativeMethods.DeleteObject(hBitmap);
+			NativeMethods.DeleteDC(hMemDC);
+			NativeMethods.ReleaseDC(IntPtr.Zero, hScreenDC);
 			pImage.Dispose();
 		}
     }	

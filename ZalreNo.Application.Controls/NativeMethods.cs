@@ -22,7 +22,7 @@ namespace ZalreNo.Application.Controls
 	/// <summary>
 	/// The Windows entry points the controls call.
 	/// </summary>
-	internal unsafe static class Module
+	internal unsafe static class NativeMethods
 	{
 		[DllImport("user32.dll")]
 		public static extern int SendMessageA(HWND__* hWnd, uint Msg, uint wParam, int lParam);
