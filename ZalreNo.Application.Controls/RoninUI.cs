@@ -654,8 +654,7 @@ namespace ZalreNo.Application.Controls
 					{
 						// Returning nonzero from LVN_ITEMCHANGING cancels the change, which keeps
 						// a disabled row from being selected.
-						System.IntPtr newNull = new System.IntPtr(1);
-						pMessage.Result = newNull;
+						pMessage.Result = new System.IntPtr(1);
 						return;
 					}
 				}
@@ -879,8 +878,7 @@ namespace ZalreNo.Application.Controls
 						// or the expand while read-only.
 						if (((code == -401) || (code == -450)) || ((code == -405) || (code == -454)))
 						{
-							System.IntPtr objectPtr = new System.IntPtr(1);
-							pMessage.Result = objectPtr;
+							pMessage.Result = new System.IntPtr(1);
 						}
 						else					
 							base.WndProc(ref pMessage);
