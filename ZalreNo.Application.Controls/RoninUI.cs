@@ -14,7 +14,7 @@ namespace ZalreNo.Application.Controls
 		public unsafe static bool PostWindowMessage(System.IntPtr hwnd, int msg, System.IntPtr wParam, System.IntPtr lParam)
 		{
 			return (NativeMethods.PostMessageA((HWND__*)hwnd.ToPointer(), (uint)msg, (uint)wParam.ToInt32(), 
-				(int)lParam.ToInt32()) == 1);
+				lParam.ToInt32()) == 1);
 		}
 
 		/// <summary>
@@ -57,8 +57,7 @@ namespace ZalreNo.Application.Controls
 		/// </summary>
 		public virtual void Clone(out UCOMIEnumString ppenum)
 		{
-			BindingListConverter pNewEnum = new BindingListConverter(m_pBindList, m_pConverter);
-			ppenum = (UCOMIEnumString)pNewEnum;
+			ppenum = new BindingListConverter(m_pBindList, m_pConverter);
 		}
 
 		public virtual int Reset()
@@ -136,8 +135,7 @@ namespace ZalreNo.Application.Controls
 
 		public virtual void Clone(out UCOMIEnumString ppenum)
 		{
-			EnumConverter pNewEnum = new EnumConverter(m_pEnumerable, m_pConverter);
-			ppenum = (UCOMIEnumString)pNewEnum;
+			ppenum = new EnumConverter(m_pEnumerable, m_pConverter);
 		}
 
 		public virtual int Reset()
@@ -619,8 +617,7 @@ namespace ZalreNo.Application.Controls
 			int ex = NativeMethods.SendMessageA(thisWnd, (uint)Windows.Constants.Messages.LVM_GETEXTENDEDLISTVIEWSTYLE, 0, 0);
 			// 0x10000 adds the double-buffer extended style while keeping whatever extended styles
 			// are already set.
-			uint flagsEx = (uint)(ex | 0x10000);
-			NativeMethods.SendMessageA(thisWnd, (uint)Windows.Constants.Messages.LVM_SETEXTENDEDLISTVIEWSTYLE, 0, (int)flagsEx);			
+			NativeMethods.SendMessageA(thisWnd, (uint)Windows.Constants.Messages.LVM_SETEXTENDEDLISTVIEWSTYLE, 0, ex | 0x10000);			
 		}
 
 		unsafe protected override void WndProc(ref Message pMessage)
@@ -786,8 +783,7 @@ namespace ZalreNo.Application.Controls
 			System.IntPtr thisPtr = base.Handle;
 			HWND__ * thisHwnd = (HWND__ *)thisPtr.ToPointer();
 			int ex = NativeMethods.SendMessageA(thisHwnd, (uint)Windows.Constants.Messages.LVM_GETEXTENDEDLISTVIEWSTYLE, 0, 0);
-			uint styleEx = (uint)(ex | 0x10000);
-			NativeMethods.SendMessageA(thisHwnd, (uint)Windows.Constants.Messages.LVM_SETEXTENDEDLISTVIEWSTYLE, 0, (int)styleEx);			
+			NativeMethods.SendMessageA(thisHwnd, (uint)Windows.Constants.Messages.LVM_SETEXTENDEDLISTVIEWSTYLE, 0, ex | 0x10000);			
 		}
 
 		protected override void WndProc(ref Message pMessage)

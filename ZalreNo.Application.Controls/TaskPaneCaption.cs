@@ -380,7 +380,7 @@ namespace ZalreNo.Application.Controls
 
             // The text starts 8 pixels in and stops 23 pixels from the right, leaving room for the
             // button, and is centred in the height minus two.
-            bounds = new RectangleF( (float)8, (((float)(Height-2) - (float)bold.Height) * 0.5f), (float)(Width - 31), (float)bold.Height);
+            bounds = new RectangleF( 8, ((Height-2) - bold.Height) * 0.5f, Width - 31, bold.Height);
             using (SolidBrush brush = new SolidBrush(ForeColor))
                 pPaintArgs.Graphics.DrawString(Text, bold, brush, bounds, StringFormat.GenericTypographic);
             
