@@ -437,10 +437,10 @@ namespace ZalreNo.Application.Controls
 				int iCheckBoxWidth;
 				// The title width is the measured text plus room for the check glyph: 18 pixels on
 				// the Win9x path, 13 otherwise.
-				SizeF m_pValueSize;
+				SizeF textSize;
 				using (Graphics pGraphics = this.CreateGraphics())
-					m_pValueSize = pGraphics.MeasureString(value, this.Font);
-				iCheckBoxWidth=(int)m_pValueSize.Width;
+					textSize = pGraphics.MeasureString(value, this.Font);
+				iCheckBoxWidth=(int)textSize.Width;
 				m_pCheckBox.Text=value;
 				if (s_bWin9X!=0)
 					m_pCheckBox.Width=iCheckBoxWidth+0x12;
