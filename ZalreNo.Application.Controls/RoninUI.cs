@@ -695,8 +695,7 @@ namespace ZalreNo.Application.Controls
 			this.SetStyle(ControlStyles.AllPaintingInWmPaint, true);
 			this.SetStyle(ControlStyles.DoubleBuffer, true);
 			this.SetStyle(ControlStyles.SupportsTransparentBackColor, true);
-			Color c = Color.Transparent;
-			this.BackColor = c;
+			this.BackColor = Color.Transparent;
 		}
 
 		//
@@ -714,16 +713,12 @@ namespace ZalreNo.Application.Controls
 
 			Rectangle fullPr = new Rectangle(0, 0, base.Width, base.Height);
 			brush = new LinearGradientBrush(fullPr, c2, c1, LinearGradientMode.Vertical);
-			Rectangle enumr = new Rectangle(0, 0, base.Width, base.Height);
-			grfx.FillRectangle(brush, enumr);
+			grfx.FillRectangle(brush, fullPr);
 			brush.Dispose();
 
 			// Do the ellipse
 			grfx.SmoothingMode = SmoothingMode.AntiAlias;
-			Color newColor2=SystemColors.Control;
-			Color newColor = SystemColors.Window;
-			Rectangle newRect = new Rectangle(0, 0, base.Width, base.Height);
-			brush = new LinearGradientBrush(newRect, newColor, newColor2, LinearGradientMode.Vertical);
+			brush = new LinearGradientBrush(fullPr, SystemColors.Window, SystemColors.Control, LinearGradientMode.Vertical);
 			// The ellipse is inset 8 pixels top and bottom and uses the reverse gradient of the
 			// background, giving a raised grip look.
 			grfx.FillEllipse(brush, 0, 8, base.Width-1, base.Height-16);
