@@ -10,7 +10,6 @@ namespace ZalreNo.Application.Controls
 {
 	public class ApiHelpers
 	{
-		[return: MarshalAs(UnmanagedType.U1)]
 		public unsafe static bool PostWindowMessage(System.IntPtr hwnd, int msg, System.IntPtr wParam, System.IntPtr lParam)
 		{
 			return (NativeMethods.PostMessageA((HWND__*)hwnd.ToPointer(), (uint)msg, (uint)wParam.ToInt32(), 
@@ -205,55 +204,44 @@ namespace ZalreNo.Application.Controls
 
 		public bool AutoAppend
 		{
-			[return: MarshalAs(UnmanagedType.U1)]
 			get {return ((((m_dwOptions >> 1) & 1)) != 0);}
-			[param: MarshalAs(UnmanagedType.U1)]
 			set {SetOption(2, value);}
 		}
 
 		public bool AutoSuggest
 		{
-			[return: MarshalAs(UnmanagedType.U1)]
 			get {return (((m_dwOptions & 1)) != 0);}
-			[param: MarshalAs(UnmanagedType.U1)]
 			set {SetOption(1, value);}
 		}
 
 		public bool Enabled
 		{
-			[return: MarshalAs(UnmanagedType.U1)]
 			get {return m_bEnabled;}
 		}
 
 		public bool FilterPrefixes
 		{
-			[return: MarshalAs(UnmanagedType.U1)]
 			get {return ((((m_dwOptions >> 3) & 1)) != 0);}
 		}
 
 		public bool RtlReading
 		{
-			[return: MarshalAs(UnmanagedType.U1)]
 			get {return ((((m_dwOptions >> 6) & 1)) != 0);}
 		}
 
 		public bool Search
 		{
-			[return: MarshalAs(UnmanagedType.U1)]
 			get {return ((((m_dwOptions >> 2) & 1)) != 0);}
 		}
 
 		public bool UpDownKeyDropsList
 		{
-			[return: MarshalAs(UnmanagedType.U1)]
 			get {return ((((m_dwOptions >> 5) & 1)) != 0);}
 		}
 
 		public bool UseTab
 		{
-			[return: MarshalAs(UnmanagedType.U1)]
 			get {return ((((m_dwOptions >> 4) & 1)) != 0);}
-			[param: MarshalAs(UnmanagedType.U1)]
 			set {SetOption(0x10, value);}
 		}
 		
@@ -420,9 +408,7 @@ namespace ZalreNo.Application.Controls
 		[Category("Appearance")]
 		public bool Checked
 		{
-			[return: MarshalAs(UnmanagedType.U1)]
 			get {return m_pCheckBox.Checked;}
-			[param: MarshalAs(UnmanagedType.U1)]
 			set {m_pCheckBox.Checked=value;}
 		}
 
@@ -677,9 +663,7 @@ namespace ZalreNo.Application.Controls
 
 		public bool Enabled
 		{
-			[return: MarshalAs(UnmanagedType.U1)]
 			get {return m_enabled;}
-			[param: MarshalAs(UnmanagedType.U1)]
 			set {m_enabled=value;}
 		}
 
@@ -817,9 +801,7 @@ namespace ZalreNo.Application.Controls
 		[Description("Determines if the control can be modified or not")]
 		public bool ReadOnly
 		{
-			[return: MarshalAs(UnmanagedType.U1)]
 			get {return m_readOnly;}
-			[param: MarshalAs(UnmanagedType.U1)]
 			set {m_readOnly=value;}
 		}
 
