@@ -55,7 +55,7 @@ namespace ZalreNo.Application.Controls
                 // drawn in its new state.
                 Refresh();
 
-                raise_OnCollapse();
+                RaiseOnCollapse();
             }
         }
 
@@ -66,7 +66,7 @@ namespace ZalreNo.Application.Controls
                 m_state = CaptionState.Expanded;
 
                 Refresh();
-                raise_OnExpand();
+                RaiseOnExpand();
             }
         }
 
@@ -403,7 +403,7 @@ namespace ZalreNo.Application.Controls
             }
         }
 
-        protected void raise_OnExpand()
+        protected void RaiseOnExpand()
         {
             if (m_onExpand != null)
                 m_onExpand();
@@ -421,7 +421,7 @@ namespace ZalreNo.Application.Controls
             }
         }
 
-        protected void raise_OnCollapse()
+        protected void RaiseOnCollapse()
         {
             if (m_onCollapse != null)
                 m_onCollapse();
