@@ -107,9 +107,9 @@ Public Class CAdvStats
 		Me.m_defense.Text = ""
 
 		If Me.m_bound Then
-			Me.m_dbs.Filters.MonsterCards.Stats.Attack = 9999
-			Me.m_dbs.Filters.MonsterCards.Stats.Defense = 9999
-			Me.m_dbs.Filters.MonsterCards.Stats.Level = 9999
+			Me.m_dbs.Filters.MonsterCards.Stats.Attack = Constants.AnyAtkDef
+			Me.m_dbs.Filters.MonsterCards.Stats.Defense = Constants.AnyAtkDef
+			Me.m_dbs.Filters.MonsterCards.Stats.Level = Constants.AnyLevel
 
 			Me.m_dbs.ApplicationViews.EndBatchUpdate(True)
 		End If
@@ -140,10 +140,10 @@ Public Class CAdvStats
 		If Me.m_attack.Text.Length = 0 Then
 			' 9999 means "no filter". MatchDatabaseState, ClearAll and the other validators use
 			' the same value, so they must change together.
-			statFilters.Attack = 9999
+			statFilters.Attack = Constants.AnyAtkDef
 		ElseIf Me.m_attack.Text = "?" Then
 			' -1 stands for "?", an unknown stat, and MatchDatabaseState shows it as "?" again.
-			statFilters.Attack = -1
+			statFilters.Attack = Constants.UnknownAtkDef
 		Else
 			statFilters.Attack = CInt(Me.m_attack.Text)
 		End If
@@ -170,9 +170,9 @@ Public Class CAdvStats
 
 		Dim statFilters As CMonsterStatFilters = Me.m_dbs.Filters.MonsterCards.Stats
 		If Me.m_defense.Text.Length = 0 Then
-			statFilters.Defense = 9999
+			statFilters.Defense = Constants.AnyAtkDef
 		ElseIf Me.m_defense.Text = "?" Then
-			statFilters.Defense = -1
+			statFilters.Defense = Constants.UnknownAtkDef
 		Else
 			statFilters.Defense = CInt(Me.m_defense.Text)
 		End If
@@ -202,7 +202,7 @@ Public Class CAdvStats
 
 		Dim statFilters As CMonsterStatFilters = Me.m_dbs.Filters.MonsterCards.Stats
 		If Me.m_level.Text.Length = 0 Then
-			statFilters.Level = 9999
+			statFilters.Level = Constants.AnyLevel
 		Else
 			statFilters.Level = CInt(Me.m_level.Text)
 		End If
@@ -264,25 +264,25 @@ Public Class CAdvStats
 		Me.m_opDefense.SelectedValue = CInt(Me.m_dbs.Filters.MonsterCards.Stats.DefenseOperator)
 
 		Dim stat As Integer = Me.m_dbs.Filters.MonsterCards.Stats.Level
-		If stat <> 9999 Then
+		If stat <> Constants.AnyLevel Then
 			Me.m_level.Text = CStr(stat)
 		Else
 			Me.m_level.Text = ""
 		End If
 
 		stat = Me.m_dbs.Filters.MonsterCards.Stats.Attack
-		If stat = 9999 Then
+		If stat = Constants.AnyAtkDef Then
 			Me.m_attack.Text = ""
-		ElseIf stat = -1 Then
+		ElseIf stat = Constants.UnknownAtkDef Then
 			Me.m_attack.Text = "?"
 		Else
 			Me.m_attack.Text = CStr(stat)
 		End If
 
 		stat = Me.m_dbs.Filters.MonsterCards.Stats.Defense
-		If stat = 9999 Then
+		If stat = Constants.AnyAtkDef Then
 			Me.m_defense.Text = ""
-		ElseIf stat = -1 Then
+		ElseIf stat = Constants.UnknownAtkDef Then
 			Me.m_defense.Text = "?"
 		Else
 			Me.m_defense.Text = CStr(stat)
