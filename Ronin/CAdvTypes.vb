@@ -205,7 +205,7 @@ Public Class CAdvTypes
       Next lvi
       ' This is true when every item was checked, including an empty list, so a full selection
       ' stays full after a rebuild.
-      Dim cmpCount As Boolean = alCurrent.Count = m_listView.Items.Count
+      Dim wasAllChecked As Boolean = alCurrent.Count = m_listView.Items.Count
 
       m_listView.BeginUpdate()
       m_listView.Items.Clear()
@@ -223,7 +223,7 @@ Public Class CAdvTypes
 
                lvi = New ListViewItem(value)
                ' Checked is set before Add, so the new item raises no ItemCheck.
-               If cmpCount OrElse alCurrent.Contains(value) Then
+               If wasAllChecked OrElse alCurrent.Contains(value) Then
                   lvi.Checked = True
                End If
                m_listView.Items.Add(lvi)
