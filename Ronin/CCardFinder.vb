@@ -249,7 +249,7 @@ Public Class CCardFinder
 
 		' Show stuff
 		If printRows.Length > 0 Then
-			RefreshListView(printRows)
+			RefreshTreeView(printRows)
 		Else
 			m_treeView.Nodes.Clear()
 		End If
@@ -260,7 +260,7 @@ Public Class CCardFinder
 		m_writeIn.SelectAll()
 	End Sub
 
-	Private Sub RefreshListView(ByRef printRows() As DataRow)
+	Private Sub RefreshTreeView(ByRef printRows() As DataRow)
 		' Create listdictionary object
 		Dim sequence As New ListDictionary
 
