@@ -252,29 +252,29 @@ Partial Public Class CCardListView
 
     Private Sub OnWriteInChanged(ByVal sender As Object, ByVal args As EventArgs) _
             Handles m_writeIn.SelectionChanged
-        Dim currrent, scan As ListViewItem
+        Dim current, scan As ListViewItem
 
         'Try not to search the whole list if we already have it
         'in our sights.
         If m_listView.SelectedItems.Count > 0 AndAlso _
                 String.Compare(m_listView.SelectedItems(0).Text, m_writeIn.Text(), True) = 0 _
-                Then currrent = m_listView.SelectedItems(0)
+                Then current = m_listView.SelectedItems(0)
 
         'Try to scroll the listview to cover whatever card is selectedtext
         'in the box right now.
-        If IsNothing(currrent) Then
+        If IsNothing(current) Then
             ' Linear, case-insensitive scan. The first item with an equal name wins.
             For Each scan In m_listView.Items
                 If String.Compare(scan.Text(), m_writeIn.Text, True) = 0 _
-                        Then currrent = scan : Exit For
+                        Then current = scan : Exit For
             Next
         End If
         ' Text that matches no card leaves the list as it is.
-        If IsNothing(currrent) Then Exit Sub
+        If IsNothing(current) Then Exit Sub
 
-        currrent.EnsureVisible()
+        current.EnsureVisible()
 
-        ApiHelpers.AsyncSelectListViewItem(m_listView, currrent.Index)
+        ApiHelpers.AsyncSelectListViewItem(m_listView, current.Index)
     End Sub
 
     ''' <summary>
