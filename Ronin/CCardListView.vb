@@ -308,7 +308,7 @@ Partial Public Class CCardListView
     Private Sub MergeUpdateList()
         Dim list As New ArrayList(m_dvCards)
         Dim front, back As Integer
-        Dim compare, vm As Integer
+        Dim compare, i As Integer
 
         ' Must use the same direction and case-insensitive compare as the list items, or the
         ' merge below removes and re-adds items that match.
@@ -348,9 +348,9 @@ Partial Public Class CCardListView
         Loop
 
         ' The items ran out, so the rows from front onward are appended in sorted order.
-        For vm = front To list.Count - 1
-            m_listView.Items.Add(CreateListItemFromRow(CType(list(vm), DataRow)))
-        Next 'vm
+        For i = front To list.Count - 1
+            m_listView.Items.Add(CreateListItemFromRow(CType(list(i), DataRow)))
+        Next 'i
     End Sub
 
     Private Sub ResizeListColumn()
