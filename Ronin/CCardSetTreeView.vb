@@ -335,7 +335,7 @@ Public Class CCardSetTreeView
         End If
     End Sub
 
-    Private Sub OnBeforeSelectBode(ByVal sender As Object, ByVal args As TreeViewCancelEventArgs) Handles m_treeView.BeforeSelect
+    Private Sub OnBeforeSelectNode(ByVal sender As Object, ByVal args As TreeViewCancelEventArgs) Handles m_treeView.BeforeSelect
         ' The pass for the refresh node works only once, because m_refreshNode is cleared on
         ' every BeforeSelect.
         Dim refreshSelected As Boolean = (args.Node Is m_refreshNode)
