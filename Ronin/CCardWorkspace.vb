@@ -320,7 +320,7 @@ Public Class CCardWorkspace
       ' process online ruings
       RaiseEvent  BeginOperation()
 
-      Dim wrp                 As CWebRequestParams       = New CWebRequestParams(CType(Me, IWebRequestHandler))
+      Dim wrp                 As CWebRequestParams       = New CWebRequestParams(Me)
       wrp.ProxyServer         = CGlobals.Options.Proxy.CreateWebProxy()
       ' The card name rides along as the request state. OnSuccess, OnFailure and OnCancel compare
       ' it with m_cardName to tell whether the reply is for the card still shown.
