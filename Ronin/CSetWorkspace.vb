@@ -43,8 +43,7 @@ Partial Public Class CSetWorkspace
         '' ctor
         '' Arg dir - Sort direction
         ''
-        Public Sub New(Optional ByVal dir As ListSortDirection = CType(0, ListSortDirection))
-            ' The default of 0 is ListSortDirection.Ascending.
+        Public Sub New(Optional ByVal dir As ListSortDirection = ListSortDirection.Ascending)
             m_sort = dir
 
         End Sub
@@ -81,7 +80,7 @@ Partial Public Class CSetWorkspace
         '' ctor
         '' Arg dir - Sort direction
         ''
-        Public Sub New(Optional ByVal dir As ListSortDirection = CType(0, ListSortDirection))
+        Public Sub New(Optional ByVal dir As ListSortDirection = ListSortDirection.Ascending)
             m_sort = dir
 
         End Sub
