@@ -304,24 +304,24 @@ Partial Public Class CSetWorkspace
         Dim selector As String = "seriesid = '" + m_selSeries.ToString("D") + "'"
 
         '' It is only possible that we have a not.  (Same deal.)
-        Dim drsCard() As DataRow = m_dbs.Tables.Series.Select(selector)
-        If drsCard.Length = 0 Then
+        Dim drsSeries() As DataRow = m_dbs.Tables.Series.Select(selector)
+        If drsSeries.Length = 0 Then
             ClearAll()
             Return
         End If
 
         ' Only the first matching series row is used.
-        Dim drCard As DataRow = drsCard(0)
+        Dim drSeries As DataRow = drsSeries(0)
 
         '' We have a card! Get all the prints.
-        Dim drsPrint() As DataRow = drCard.GetChildRows(m_drPrintToSeries)
+        Dim drsPrint() As DataRow = drSeries.GetChildRows(m_drPrintToSeries)
 
         '' Ready to get info.
         '' Note we don't show the -name- of the series, as that is "Series 1" or something similarly
 
         '' vague.
-        m_name.Text = CStr(drCard(m_dcDescription))
-        m_stats.Text = CStr(drCard(m_dcCode))
+        m_name.Text = CStr(drSeries(m_dcDescription))
+        m_stats.Text = CStr(drSeries(m_dcCode))
 
         If drsPrint.Length <> 1 Then
             ' Yields for example "CODE / 12 cards", and "0 cards" for a series with no prints.
