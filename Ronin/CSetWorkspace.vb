@@ -333,11 +333,11 @@ Partial Public Class CSetWorkspace
         End If
 
 
-        Dim dcount As Integer
-        Dim ncount As Integer
-        Dim pcount As Integer
-        Dim scount As Integer
-        Dim prcount As Integer
+        Dim numberWidth As Integer
+        Dim textWidth As Integer
+        Dim nameWidth As Integer
+        Dim statsWidth As Integer
+        Dim printWidth As Integer
 
         m_cardList.BeginUpdate()
         m_cardList.Items.Clear()
@@ -362,20 +362,20 @@ Partial Public Class CSetWorkspace
                 '' Bleh, we're doign compare.
                 Dim len As SizeF = g.MeasureString(num, m_cardList.Font)
                 ' CInt rounds to the nearest whole pixel rather than truncating.
-                ncount = CInt(len.Width)
-                dcount = Math.Max(dcount, ncount)
+                textWidth = CInt(len.Width)
+                numberWidth = Math.Max(numberWidth, textWidth)
 
                 len = g.MeasureString(name, m_cardList.Font)
-                ncount = CInt(len.Width)
-                pcount = Math.Max(pcount, ncount)
+                textWidth = CInt(len.Width)
+                nameWidth = Math.Max(nameWidth, textWidth)
 
                 len = g.MeasureString(stats, m_cardList.Font)
-                ncount = CInt(len.Width)
-                scount = Math.Max(scount, ncount)
+                textWidth = CInt(len.Width)
+                statsWidth = Math.Max(statsWidth, textWidth)
 
                 len = g.MeasureString(pr, m_cardList.Font)
-                ncount = CInt(len.Width)
-                prcount = Math.Max(prcount, ncount)
+                textWidth = CInt(len.Width)
+                printWidth = Math.Max(printWidth, textWidth)
 
                 '' Greyed out until we check to see if it is enabled.
                 Dim rgs(3) As String
@@ -402,10 +402,10 @@ Partial Public Class CSetWorkspace
             '' And now, we know how long to make our columns.
             '' Add 10 to the length for margins.
             '' That's right.
-            m_listColCode.Width = dcount + 10
-            m_listColName.Width = pcount + 10
-            m_listColStats.Width = scount + 10
-            m_listColPrint.Width = prcount + 10
+            m_listColCode.Width = numberWidth + 10
+            m_listColName.Width = nameWidth + 10
+            m_listColStats.Width = statsWidth + 10
+            m_listColPrint.Width = printWidth + 10
 
             ' Must run after EnableViewableItems, which reorders the list by cardid. This puts the
             ' rows back in card number order.
