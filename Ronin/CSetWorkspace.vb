@@ -256,14 +256,14 @@ Partial Public Class CSetWorkspace
         rgItems.Sort(New ListViewTagComparer(ListSortDirection.Ascending))
 
         Dim cItems As Integer = rgItems.Count
-        Dim cPrints As Integer = CType(m_dbs.ApplicationViews.Print, ICollection).Count
+        Dim cPrints As Integer = m_dbs.ApplicationViews.Print.Count
 
         ' A merge walk over two lists that must both be ascending by cardid under the same
         ' ordering. The print view's order is taken as given here, so a view in any other order
         ' leaves matching cards grey.
         While (idx1 < cItems) AndAlso (idx2 < cPrints)
             Dim lviSup As ZalreNo.Application.Controls.ListViewItemEx = CType(rgItems.Item(idx1), ZalreNo.Application.Controls.ListViewItemEx)
-            Dim dr As DataRow = CType(CType(m_dbs.ApplicationViews.Print, IList).Item(idx2), DataRow)
+            Dim dr As DataRow = CType(m_dbs.ApplicationViews.Print(idx2), DataRow)
             Dim cardid As Object = dr(m_dcCardID)
 
             Dim comp As Integer = CType(lviSup.Tag, Guid).CompareTo(cardid)
