@@ -262,17 +262,17 @@ Partial Public Class CSetWorkspace
         ' ordering. The print view's order is taken as given here, so a view in any other order
         ' leaves matching cards grey.
         While (idx1 < cItems) AndAlso (idx2 < cPrints)
-            Dim lviSup As ZalreNo.Application.Controls.ListViewItemEx = CType(rgItems.Item(idx1), ZalreNo.Application.Controls.ListViewItemEx)
+            Dim lvi As ZalreNo.Application.Controls.ListViewItemEx = CType(rgItems.Item(idx1), ZalreNo.Application.Controls.ListViewItemEx)
             Dim dr As DataRow = CType(m_dbs.ApplicationViews.Print(idx2), DataRow)
             Dim cardid As Object = dr(m_dcCardID)
 
-            Dim comp As Integer = CType(lviSup.Tag, Guid).CompareTo(cardid)
+            Dim comp As Integer = CType(lvi.Tag, Guid).CompareTo(cardid)
             If comp < 0 Then
                 idx1 = idx1 + 1
 
             ElseIf comp = 0 Then
-                lviSup.ForeColor = SystemColors.ControlText
-                lviSup.Enabled = True
+                lvi.ForeColor = SystemColors.ControlText
+                lvi.Enabled = True
 
                 ' Both sides advance on a match, so two items with the same cardid against one
                 ' print row enable only the first of them.
