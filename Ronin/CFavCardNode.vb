@@ -14,7 +14,7 @@ Public Class CFavCardNode
     Friend Sub New(ByVal dispInfo As CCardDisplayInfo, ByVal parentFolder As String)
 
         ' Card images start after the four folder icons, so colour code 2 uses image 6.
-        m_imageIndex = 4 + CInt(dispInfo.ColorCode)
+        m_imageIndex = FavoritesImages.BaseCardValue + CInt(dispInfo.ColorCode)
         m_parent = parentFolder
 
         ImageIndex = m_imageIndex
@@ -45,8 +45,8 @@ Public Class CFavCardNode
                     SelectedImageIndex = m_imageIndex
                     ForeColor = SystemColors.ControlText
                 Else
-                    ImageIndex = 10
-                    SelectedImageIndex = 10
+                    ImageIndex = FavoritesImages.GrayCard
+                    SelectedImageIndex = FavoritesImages.GrayCard
                     ForeColor = SystemColors.GrayText
                 End If
             End If

@@ -38,9 +38,9 @@ Public Class CFavFolderNode
 
         ' Image list layout: 0 closed, 1 open, 2 default closed, 3 default open.
         If m_default Then
-            folderImage = 2
+            folderImage = FavoritesImages.ClosedFolderDefault
         Else
-            folderImage = 0
+            folderImage = FavoritesImages.ClosedFolder
         End If
         ImageIndex = folderImage
         SelectedImageIndex = folderImage
@@ -81,15 +81,15 @@ Public Class CFavFolderNode
                 Dim folderImage As Integer
                 If m_open Then
                     If Not m_default Then
-                        folderImage = 1
+                        folderImage = FavoritesImages.OpenFolder
                     Else
-                        folderImage = 3
+                        folderImage = FavoritesImages.OpenFolderDefault
                     End If
                 Else
                     If Not m_default Then
-                        folderImage = 0
+                        folderImage = FavoritesImages.ClosedFolder
                     Else
-                        folderImage = 2
+                        folderImage = FavoritesImages.ClosedFolderDefault
                     End If
                 End If
                 ImageIndex = folderImage
