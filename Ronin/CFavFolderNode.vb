@@ -74,10 +74,10 @@ Public Class CFavFolderNode
     End Property
 
     Public WriteOnly Property Open() As Boolean
-        Set(ByVal nopen As Boolean)
+        Set(ByVal value As Boolean)
             ' The image changes only when the state actually changes.
-            If nopen <> m_open Then
-                m_open = nopen
+            If value <> m_open Then
+                m_open = value
                 Dim folderImage As Integer
                 If m_open Then
                     If Not m_default Then
